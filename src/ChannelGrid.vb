@@ -109,7 +109,7 @@ Public Class ChannelGrid
         ' 20 rounds to 15, and 300 exceeds 297.9, so the height becomes 14.
         BoxHeight = (Me.Height - (Me.Height / 10)) / NumDown
         If BoxHeight * NumDown > (Me.Height - (Me.Height / 10)) Then BoxHeight -= 1
-        Dim myF As New Font("system", BoxHeight / 4, FontStyle.Bold)
+        Dim myF As New Font("system", CSng(BoxHeight / 4), FontStyle.Bold)
         Dim tSize As SizeF
         If ChannelMode Then
             Dim chanOffset As Integer
@@ -168,13 +168,13 @@ Public Class ChannelGrid
                     myE = Color.Red
                 Case 3 'Fail
                     g.DrawRectangle(New Pen(Color.Red), iLeft, iTop, BoxWidth, BoxHeight)
-                    g.FillRectangle(New SolidBrush(Color.Red), iLeft, iTop + (BoxHeight / 2), BoxWidth, BoxHeight / 2)
+                    g.FillRectangle(New SolidBrush(Color.Red), iLeft, CSng(iTop + (BoxHeight / 2)), BoxWidth, CSng(BoxHeight / 2))
                     myE = Color.White
             End Select
         Else
             ' In output mode the top half is filled blue and the level text keeps the default
             ' gray.
-            g.FillRectangle(New SolidBrush(Color.Blue), iLeft, iTop, BoxWidth, BoxHeight / 2)
+            g.FillRectangle(New SolidBrush(Color.Blue), iLeft, iTop, BoxWidth, CSng(BoxHeight / 2))
         End If
         FillerBrush = New SolidBrush(myE)
         tSize = g.MeasureString(chanNum, myF)

@@ -32,6 +32,7 @@ Partial Public Class Form1
     Dim strChannelText As String = nameForChannels
     Dim strCurrentLookPage As String = ""
     Dim strCurrentCueList As String = ""
+    Dim strPlaybackCue As String = ""
 
 
 #End Region
