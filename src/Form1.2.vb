@@ -138,16 +138,15 @@ Partial Public Class Form1
         IntializeChKButtons()
 
         ' Each call below moves its page to index 1 and pushes the pages moved before it one place
-        ' later. The last call ends up first, so the final order after index 0 is Chan, Grid, Cue,
-        ' Sub, Fkey, Check, Setup. Index 0 is never moved. To add or reorder tabs, insert the call
-        ' in reverse of the wanted order.
+        ' later. The last call ends up first, so the final order after index 0 (Chan, never moved)
+        ' is Grid, Cue, Sub, Fkey, Check, Setup, the order timeRequest_Tick's constants name. To
+        ' add or reorder tabs, insert the call in reverse of the wanted order.
         tabSelect.Controls.SetChildIndex(tabPageSetup, 1)
         tabSelect.Controls.SetChildIndex(TabPageCheck, 1)
         tabSelect.Controls.SetChildIndex(tabPageFkey, 1)
         tabSelect.Controls.SetChildIndex(tabPageSub, 1)
         tabSelect.Controls.SetChildIndex(tabPageCue, 1)
         tabSelect.Controls.SetChildIndex(taPageGrid, 1)
-        tabSelect.Controls.SetChildIndex(tabPageChan, 1)
     End Sub
 
 #End Region

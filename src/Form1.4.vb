@@ -49,7 +49,7 @@ Partial Public Class Form1
         ' With no stored IP the form opens on the setup tab.
         If GetRegIP() Is Nothing Then
             tbxSetupIP.Text = ""
-            tabSelect.SelectedIndex = 5
+            tabSelect.SelectedIndex = 6
 
         Else
             tbxSetupIP.Text = GetRegIP()

@@ -244,8 +244,9 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
         If (ValidateIp()) Then
             'enter address into the Registry
             SetRegIP(tbxSetupIP.Text)
-            'set global vars to begin using new address
+            'set global vars to begin using new address; the next call connects to HOSTNAME
             TCPstate = 0
+            TelnetConnection.CloseInstance()
             LblWarning.Visible = False
         End If
     End Sub

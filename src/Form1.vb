@@ -77,7 +77,7 @@ Partial Public Class Form1
     Dim iFkeyStart As Integer
     Dim iTimeSlot As Integer
 
-    Dim strCueToRecord As String
+    Dim strCueToRecord As String = ""
     ''' <summary>
     ''' Declared Integer; assigning True stores -1 and assigning False stores 0.
     ''' </summary>
