@@ -434,6 +434,8 @@ Public Class CuePanel
         lsvCues.ForeColor = Color.White
         lsvCues.Location = New Point(0, CInt(Me.Height / 3))
         lsvCues.Size = New Size(CInt(Me.Width / 2), CInt(2 * (Me.Height / 3)))
+        ' The lock icon sits over the cue list's first header column.
+        pxbLock.Location = lsvCues.Location
         panCue.Size = New Size(CInt(Me.Width / 2), CInt(2 * (Me.Height / 3)))
         panCue.Location = New Point(CInt(Me.Width / 2), CInt(Me.Height / 3))
         colPlayback.Width = CInt(Me.Width / 3)
@@ -459,6 +461,10 @@ Public Class CuePanel
         lsvCues.Parent = Me
         Controls.Add(panCue)
         panCue.Parent = Me
+        Controls.Add(pxbLock)
+        pxbLock.Size = imgLock.ImageSize
+        pxbLock.Image = imgLock.Images(1)
+        pxbLock.BringToFront()
 
         panCue.BackColor = Color.Black
         lsvPlayBacks.BackColor = Color.Black

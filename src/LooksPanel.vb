@@ -67,6 +67,10 @@ Public Class LooksPanel
             potarray(iCount).ForeColor = Color.DarkOrange
             potarray(iCount).BackColor = Color.Black
             potarray(iCount).TextColor = Color.Orange
+            Me.Controls.Add(SubTxtArray(iCount + 1))
+            SubTxtArray(iCount + 1).Font = New Font("Tahoma", 8.0!, FontStyle.Regular)
+            SubTxtArray(iCount + 1).ForeColor = Color.Orange
+            SubTxtArray(iCount + 1).TextAlign = ContentAlignment.TopCenter
         Next
     End Sub
 
@@ -306,7 +310,9 @@ Public Class LooksPanel
 
         For iCount = 0 To potarray.Length - 1
             If potarray(iCount) IsNot Nothing Then
-                potarray(iCount).Top = 10
+                ' The look's name stands above its fader.
+                SubTxtArray(iCount + 1).SetBounds(iCount * iPotWidth + 12, 0, iPotWidth, 16)
+                potarray(iCount).Top = 16
                 potarray(iCount).Left = iCount * iPotWidth + iPotWidth / 2
                 potarray(iCount).Height = iHeight
                 potarray(iCount).Width = 24

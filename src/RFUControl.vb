@@ -42,7 +42,7 @@ Public Class RFUControl
     'NOTE: The following procedure is required by the Component Designer
     'It can be modified using the Component Designer.
     'Do not modify it using the code editor.
-    Friend WithEvents RfuPanel1 As RFUPanel
+    Public WithEvents RfuPanel1 As RFUPanel
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.RfuPanel1 = New RFUPanel()
         '

@@ -36,7 +36,7 @@ Public Class RFUPanel
         SetupPnl.DisableIPEdit()
     End Sub
     Public Sub EnableIPEdit()
-        SetupPnl.DisableIPEdit()
+        SetupPnl.EnableIPEdit()
     End Sub
     Public Property ConsoleUrl() As String
         Get
