@@ -241,7 +241,9 @@ Public Class TelnetConnection
         Catch ex As System.Net.Sockets.SocketException
             Cleanup(ex)
         Catch ex2 As Exception
-            busy = False
+            ' E.g. CloseInstance disposed the socket while it connected: Cleanup ends TCPstate 1,
+            ' which would otherwise keep every later IsOpen False.
+            Cleanup(ex2)
         End Try
     End Sub
 
