@@ -1,0 +1,220 @@
+Imports Microsoft.Win32
+
+''' <summary>Jobs 12 to 20: RFUPanel taken from an RFUControl and placed in a host form.</summary>
+Public Class PanelTests
+    Inherits Harness
+
+    Private host As Form
+
+    Private Function Place() As RFUPanel
+        Dim panel As RFUPanel = New RFUControl().RfuPanel1
+        host = New Form()
+        host.ClientSize = New Size(306, 442)
+        panel.Dock = DockStyle.Fill
+        host.Controls.Add(panel)
+        host.Show()
+        Return panel
+    End Function
+
+    Private Shared Function View(Of T)(ByVal panel As RFUPanel, ByVal name As String) As T
+        Return CType(Field(panel, name), T)
+    End Function
+
+    Private Shared Function RegValue(ByVal name As String) As Object
+        Return Registry.CurrentUser.OpenSubKey(RegKey).GetValue(name)
+    End Function
+
+    <Fact>
+    Public Sub Job12_PanelLoadsAddressAndGridFromRegistryAndOpensOnSetup()
+        Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(RegKey)
+        key.SetValue("IPaddress", "127.0.0.2")
+        key.SetValue("GridWidth", "4")
+        key.SetValue("GridHeight", "3")
+        Dim panel As RFUPanel = Place()
+        Assert.Equal("127.0.0.2", panel.ConsoleUrl)
+        Assert.Equal({4, 3}, {panel.ChannelGridNumAcross, panel.ChannelGridNumDown})
+        Assert.True(View(Of SetupPanel)(panel, "SetupPnl").Visible)
+        Assert.True(panel.SetupButton.Down)
+    End Sub
+
+    <Fact>
+    Public Sub Job13_ViewButtonsSwitchViews()
+        Dim panel As RFUPanel = Place()
+        Dim views As New Dictionary(Of MyButton, String) From {
+            {panel.ChanButton, "ChKeys"}, {panel.GridButton, "ChGrid"}, {panel.CueButton, "CuesPanel"},
+            {panel.LooksButton, "LooksPnl"}, {panel.CheckButton, "FixtureCheck"}, {panel.SetupButton, "SetupPnl"}}
+        For Each button As MyButton In views.Keys
+            Press(button)
+            For Each name As String In views.Values
+                Assert.Equal(name = views(button), View(Of Control)(panel, name).Visible)
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Job14_KeypadSetsLevelsCapturesOutputsAndRecords()
+        Dim panel As RFUPanel = Place()
+        Dim pad As ChannelKeys = View(Of ChannelKeys)(panel, "ChKeys")
+        Press(panel.ChanButton)
+        WaitOpen()
+        Keys(pad, "2", "@", "6", "Enter")
+        WaitReceived("HC.SetLevel('','60%')")
+        Assert.Equal("60", Fixture(2)("intensity"))
+        CallOn(pad, "DoChanTimer", 0)
+        Assert.Equal("Channel: 2 = 60%", Field(pad, "lblLevel").Text)
+
+        CallOn(pad, "mnuCueList_Popup", pad, EventArgs.Empty)
+        CType(Field(pad, "mnuCueList"), ContextMenu).MenuItems(1).PerformClick()
+        Keys(pad, "Rec", "Cue", "3", "Enter")
+        WaitReceived("HC.RecordCue( 'Chase',3 )")
+
+        Keys(pad, "Output", "7", "@", "3", "0", "Enter")
+        WaitReceived("HC.OutputCapture( 7, '30%' )")
+        Assert.Equal(30, Console.Show.OutputValue(7))
+        CallOn(pad, "DoChanTimer", 0)
+        Assert.Equal("Output Mode", Field(pad, "lblLevel").Text)
+        Keys(pad, "7", "Rel")
+        WaitReceived("HC.OutputRelease( 7 )")
+        Assert.Equal(0, Console.Show.OutputValue(7))
+    End Sub
+
+    <Fact>
+    Public Sub Job15_GridShowsAPageOfFixturesOrOutputs()
+        Dim panel As RFUPanel = Place()
+        panel.ChannelGridNumAcross = 4
+        panel.ChannelGridNumDown = 2
+        Dim grid As ChannelGrid = View(Of ChannelGrid)(panel, "ChGrid")
+        Press(panel.GridButton)
+        WaitOpen()
+        Fixture(1)("intensity") = "45"
+        CallOn(grid, "DoGridTimer")
+        Assert.Equal({"32769", "45"}, {grid.ChanNumbers(0), grid.ChanLevels(0)})
+
+        ' Past the last patched fixture the page is empty, so the grid steps back.
+        Press(Field(grid, "PageUpButton"))
+        Press(Field(grid, "PageUpButton"))
+        CallOn(grid, "DoGridTimer")
+        Assert.Equal(8, Field(grid, "LevelStart"))
+
+        Press(Field(grid, "OutputButton"))
+        CallOn(grid, "DoGridTimer")
+        Assert.Equal(8, grid.ChanLevels.Count)
+        Assert.Equal(New Object() {9, 0}, {grid.ChanNumbers(0), grid.ChanLevels(0)})
+        Press(Field(grid, "PageDownButton"))
+        CallOn(grid, "DoGridTimer")
+        Assert.Equal(New Object() {1, 45}, {grid.ChanNumbers(0), grid.ChanLevels(0)})
+    End Sub
+
+    <Fact>
+    Public Sub Job16_CuesViewListsAndGoes_LockIconToggles()
+        Dim panel As RFUPanel = Place()
+        Dim cues As CuePanel = View(Of CuePanel)(panel, "CuesPanel")
+        Press(panel.CueButton)
+        WaitOpen()
+        CallOn(cues, "DoCueTimer", 0)
+        CallOn(cues, "DoCueTimer", 1)
+        Assert.Equal(4, Field(cues, "lsvCues").Items.Count)
+        Press(Field(cues, "bntCueGo"))
+        WaitReceived("HC.CueListGo('Main');")
+        CallOn(cues, "DoCueTimer", 0)
+        Assert.Equal("1 Preset", Field(cues, "lsvPlayBacks").Items(0).SubItems(1).Text)
+
+        Dim lock As PictureBox = Field(cues, "pxbLock")
+        Assert.Same(cues, lock.Parent)
+        Assert.NotNull(lock.Image)
+        Press(lock)
+        Assert.True(CBool(Field(cues, "bolScrollLock")))
+        Press(lock)
+        Assert.False(CBool(Field(cues, "bolScrollLock")))
+    End Sub
+
+    <Fact>
+    Public Sub Job17_LooksViewShowsNamesAndFades()
+        Dim panel As RFUPanel = Place()
+        Dim looks As LooksPanel = View(Of LooksPanel)(panel, "LooksPnl")
+        Press(panel.LooksButton)
+        WaitOpen()
+        CallOn(looks, "DoSubTimer", 0)
+        CallOn(looks, "DoSubTimer", 1)
+        Dim name1 As Label = Field(looks, "lblSubTxt1")
+        Assert.Equal("Wash", name1.Text)
+        Assert.Same(looks, name1.Parent)
+        Assert.True(name1.Visible)
+
+        CType(Field(looks, "pot3"), MyPot).Level = 25
+        CallOn(looks, "DoSubTimer", 2)
+        WaitReceived("HC.LookFade('Stage','3',25);")
+        Assert.Equal("25", Console.Show.LookPages(0).Children(2)("value"))
+    End Sub
+
+    <Fact>
+    Public Sub Job18_CheckViewChecksAndFlashes()
+        Dim panel As RFUPanel = Place()
+        Dim check As FixtureChecker = View(Of FixtureChecker)(panel, "FixtureCheck")
+        Press(panel.CheckButton)
+        WaitOpen()
+        CallOn(check, "DoCheckTimer", 0)
+        Keys(check, "Clear", "2")
+        Assert.Equal("12", Field(check, "txtFixture").Text)
+        Keys(check, "<")
+        Press(Field(check, "btnFixON"))
+        WaitReceived("HC.SetLevel('','80%')")
+        Assert.Equal("80", Fixture(1)("intensity"))
+        Press(Field(check, "btnChkNext"))
+        WaitReceived("HC.Select('2');")
+
+        Field(check, "tabCheck").SelectedIndex = 2
+        Press(Field(check, "btnFlOutNext"))
+        WaitLast("HC.FlashOutput('2');")
+        Assert.Equal(2, Console.Show.FlashedOutput)
+        Field(check, "tabCheck").SelectedIndex = 1
+        WaitLast("HC.FlashFixture('0');")
+        Assert.Equal(0, Console.Show.FlashedOutput)
+    End Sub
+
+    <Fact>
+    Public Sub Job19_SetupShowsStatusAndAppliesAddressAndGrid()
+        Dim panel As RFUPanel = Place()
+        Dim setup As SetupPanel = View(Of SetupPanel)(panel, "SetupPnl")
+        WaitOpen()
+        CallOn(setup, "DoSetupTimer", 0)
+        Assert.Equal("Palette Engine Version: 3.2.145", Field(setup, "InfoBox").Text)
+        Assert.Equal("127.0.0.1 Online", Field(setup, "InfoBox2").Text)
+
+        Field(setup, "IpBox").Text = "localhost"
+        Field(setup, "AcrossBox").Text = "3"
+        Field(setup, "DownBox").Text = "2"
+        Press(Field(setup, "ApplyButton"))
+        Assert.Equal({"localhost", "3", "2"}, {RegValue("IPaddress"), RegValue("GridWidth"), RegValue("GridHeight")})
+        Assert.Equal("localhost", HOSTNAME)
+        Assert.Equal(3, View(Of ChannelGrid)(panel, "ChGrid").GridWidth)
+        WaitOpen()
+    End Sub
+
+    <Fact>
+    Public Sub Job20_HostCallsDoWhatTheySay()
+        Dim panel As RFUPanel = Place()
+        panel.ConsoleUrl = "localhost"
+        Assert.Equal("localhost", HOSTNAME)
+        Assert.Equal("localhost", RegValue("IPaddress"))
+        panel.ChannelGridNumAcross = 6
+        panel.ChannelGridNumDown = 7
+        Assert.Equal({"6", "7"}, {RegValue("GridWidth"), RegValue("GridHeight")})
+        Assert.Equal(6, View(Of ChannelGrid)(panel, "ChGrid").GridWidth)
+        WaitOpen()
+        Assert.Equal("Online", panel.ConnectionStatus())
+
+        panel.Cleanup()
+        Assert.Null(GetType(TelnetConnection).GetField("cn", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing))
+
+        Dim ipBox As TextBox = Field(View(Of SetupPanel)(panel, "SetupPnl"), "IpBox")
+        panel.DisableIPEditing()
+        Assert.False(ipBox.Enabled)
+        panel.EnableIPEdit()
+        Assert.True(ipBox.Enabled)
+    End Sub
+
+    Protected Overrides Sub Finish()
+        If host IsNot Nothing Then host.Close()
+    End Sub
+End Class
