@@ -5,7 +5,7 @@ Public Class Form1Tests
     Inherits Harness
 
     Private Function Open(Optional ByVal storedAddress As String = "127.0.0.1") As Form1
-        If storedAddress IsNot Nothing Then Registry.CurrentUser.CreateSubKey(RegKey).SetValue("IPaddress", storedAddress)
+        If storedAddress IsNot Nothing Then Store("IPaddress", storedAddress)
         Dim f As New Form1()
         f.Show()
         WaitOpen()
@@ -13,8 +13,8 @@ Public Class Form1Tests
     End Function
 
     ''' <summary>Runs the poll timer's handler, as its Tick does, on the given tab.</summary>
-    Private Sub Tick(ByVal f As Form1, ByVal tab As Integer, Optional ByVal times As Integer = 1)
-        f.tabSelect.SelectedIndex = tab
+    Private Sub Tick(ByVal f As Form1, ByVal page As TabPage, Optional ByVal times As Integer = 1)
+        f.tabSelect.SelectedTab = page
         For i As Integer = 1 To times
             CallOn(f, "timeRequest_Tick", f, EventArgs.Empty)
         Next
@@ -28,7 +28,7 @@ Public Class Form1Tests
         f.Close()
 
         f = Open("127.0.0.1")
-        Tick(f, 0)
+        Tick(f, f.tabPageChan)
         Assert.Equal("Connected To: 127.0.0.1", f.MenuItem1.Text)
         f.Close()
     End Sub
@@ -39,7 +39,7 @@ Public Class Form1Tests
         Try
             second.Show.EngineVersion = "4.5.6"
             Dim f As Form1 = Open()
-            f.tabSelect.SelectedIndex = 6
+            f.tabSelect.SelectedTab = f.tabPageSetup
             f.tbxSetupIP.Text = "no such host!"
             Press(f.btxSetupApply)
             Assert.Equal("Not a valid address", f.lblSetupMessage.Text)
@@ -49,11 +49,11 @@ Public Class Form1Tests
             Assert.Equal("127.0.0.2", Registry.CurrentUser.OpenSubKey(RegKey).GetValue("IPaddress"))
             WaitOpen()
             SetField(f, "iTimeSlot", 1)
-            Tick(f, 6)
+            Tick(f, f.tabPageSetup)
             Assert.Equal("Palette Engine Version: 4.5.6", f.labMarquee.Text)
-            Tick(f, 0)
+            Tick(f, f.tabPageChan)
             Keys(f.panChan, "Rel")
-            WaitReceivedOn(second, "HC.ReleaseAll()")
+            WaitReceived("HC.ReleaseAll()", second)
             Assert.Equal("", Received())
             f.Close()
         Finally
@@ -61,18 +61,10 @@ Public Class Form1Tests
         End Try
     End Sub
 
-    Private Shared Sub WaitReceivedOn(ByVal s As Server, ByVal text As String)
-        Dim until As Date = Date.Now.AddSeconds(5)
-        While Not String.Join(vbLf, s.Received.ToArray()).Contains(text)
-            Assert.True(Date.Now < until, "the second console did not receive " & text)
-            Threading.Thread.Sleep(10)
-        End While
-    End Sub
-
     <Fact>
     Public Sub Job03_FixKeysSelectAndSetLevels_NextSkipsUnpatched()
         Dim f As Form1 = Open()
-        Tick(f, 0)
+        Tick(f, f.tabPageChan)
         Keys(f.panChan, "1", "+", "3", "Thru", "5", "-", "4", "@", "5", "5", "Enter")
         WaitReceived("HC.SetLevel('','55%')")
         Assert.Contains("HC.Select('1+3/5-4');", Received())
@@ -105,19 +97,19 @@ Public Class Form1Tests
     Public Sub Job04_ShowAndSnextWatchAFixtureLevel()
         Fixture(3)("intensity") = "40"
         Dim f As Form1 = Open()
-        Tick(f, 0)
+        Tick(f, f.tabPageChan)
         Keys(f.panChan, "3", "Show")
-        Tick(f, 0)
+        Tick(f, f.tabPageChan)
         Assert.Equal("Fixture: 3 = 40%", f.lblLevel.Text)
         Keys(f.panChan, "Snext")
-        Tick(f, 0)
+        Tick(f, f.tabPageChan)
         Assert.Equal("Fixture: 5 = 0%", f.lblLevel.Text)
     End Sub
 
     <Fact>
     Public Sub Job05_RecordCueAndLook_BackspaceStepsOut()
         Dim f As Form1 = Open()
-        Tick(f, 0)
+        Tick(f, f.tabPageChan)
         Keys(f.panChan, "Rec", "<")
         Assert.Equal("", f.txtChan.Text)
 
@@ -146,19 +138,19 @@ Public Class Form1Tests
         Fixture(1)("intensity") = "30"
         Dim f As Form1 = Open()
         Dim grid As clsChannelGrid = CType(Field(f, "mychangrid"), clsChannelGrid)
-        Tick(f, 1)
+        Tick(f, f.taPageGrid)
         Assert.Equal("32769", grid.ChanNumbers(0))
         Assert.Equal("30", grid.ChanLevels(0))
 
         Press(f.bntGridDimmer)
-        Tick(f, 1)
+        Tick(f, f.taPageGrid)
         Assert.Equal(25, grid.ChanLevels.Count)
         Assert.Equal(30, grid.ChanLevels(0))
         Press(f.bntGridRight)
-        Tick(f, 1)
+        Tick(f, f.taPageGrid)
         Assert.Equal(26, grid.ChanNumbers(0))
         Press(f.bntGridLeft)
-        Tick(f, 1)
+        Tick(f, f.taPageGrid)
         Assert.Equal(1, grid.ChanNumbers(0))
     End Sub
 
@@ -167,14 +159,14 @@ Public Class Form1Tests
         Dim f As Form1 = Open()
         Dim main As ShowItem = Console.Show.CueLists(0)
         SetField(f, "iTimeSlot", 0)
-        Tick(f, 2, 2)
+        Tick(f, f.tabPageCue, 2)
         Assert.Equal("Main", f.lsvPlaybacks.Items(0).Text)
         Assert.Equal(4, f.lsvCues.Items.Count)
         Assert.Equal("2.5", f.lsvCues.Items(2).Text)
 
         Keys(f.panCue, "GO")
         WaitReceived("HC.CueListGo('Main');")
-        Tick(f, 2, 2)
+        Tick(f, f.tabPageCue, 2)
         Assert.Equal("1 Preset", f.lsvPlaybacks.Items(0).SubItems(1).Text)
         Assert.Equal("2 Opening", f.lsvPlaybacks.Items(0).SubItems(2).Text)
 
@@ -201,19 +193,19 @@ Public Class Form1Tests
     <Fact>
     Public Sub Job08_SubsFadersShowAndFadeLooks()
         Dim f As Form1 = Open()
-        Tick(f, 3)
+        Tick(f, f.tabPageSub)
         Assert.Equal(1, f.cboSubPage.Items.Count)
         Assert.Equal("Stage", f.cboSubPage.Items(0))
-        Tick(f, 3)
+        Tick(f, f.tabPageSub)
         Assert.Equal({"Wash", "Spots", "Back", ""}, {f.lblSubTxt1.Text, f.lblSubTxt2.Text, f.lblSubTxt3.Text, f.lblSubTxt4.Text})
 
         CType(Field(f, "pot2"), MyPot).Level = 80
-        Tick(f, 3)
+        Tick(f, f.tabPageSub)
         WaitReceived("HC.LookFade('Stage','2',80);")
         Assert.Equal("80", Console.Show.LookPages(0).Children(1)("value"))
 
         Press(f.btnSubForward)
-        Tick(f, 3)
+        Tick(f, f.tabPageSub)
         Assert.Equal("7", CType(Field(f, "pot1"), MyPot).Text)
         Assert.Equal("", f.lblSubTxt1.Text)
     End Sub
@@ -222,7 +214,7 @@ Public Class Form1Tests
     Public Sub Job09_MacroKeysShowAndSetVariables()
         Console.Show.VariablePages(0).Children(1)("value") = "1"
         Dim f As Form1 = Open()
-        Tick(f, 4, 2)
+        Tick(f, f.tabPageFkey, 2)
         Assert.Equal("Effects", f.cboFKpage.Text)
         Dim key1 As FKey = CType(Field(f, "Fkey1"), FKey)
         Assert.Equal("Smoke", Field(key1, "strLabel"))
@@ -237,7 +229,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub Job10_CheckAndFlash_LeavingTheTabEndsFlashes()
         Dim f As Form1 = Open()
-        Tick(f, 5)
+        Tick(f, f.TabPageCheck)
         Press(f.btnFixON)
         WaitReceived("HC.SetLevel('','80%')")
         Assert.Equal("80", Fixture(1)("intensity"))
@@ -250,7 +242,7 @@ Public Class Form1Tests
 
         f.chkAutoAdv.Checked = True
         SetField(f, "iTimeSlot", 0)
-        Tick(f, 5)
+        Tick(f, f.TabPageCheck)
         Assert.Equal("2", f.txtFixture.Text)
 
         Keys(f.TabPageCheck, "Clear", "3")
@@ -264,7 +256,7 @@ Public Class Form1Tests
         WaitReceived("HC.FlashOutput('1');")
         Assert.Equal(1, Console.Show.FlashedOutput)
 
-        Tick(f, 0)
+        Tick(f, f.tabPageChan)
         WaitLast("HC.FlashFixture('0');")
         Assert.Equal({0, 0}, {Console.Show.FlashedFixture, Console.Show.FlashedOutput})
     End Sub

@@ -41,6 +41,14 @@ Public MustInherit Class Harness
     Protected Overridable Sub Finish()
     End Sub
 
+    ''' <summary>Stores values in the program's registry key, as name, value, name, value...</summary>
+    Protected Shared Sub Store(ByVal ParamArray nameValues() As String)
+        Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(RegKey)
+        For i As Integer = 0 To nameValues.Length - 1 Step 2
+            key.SetValue(nameValues(i), nameValues(i + 1))
+        Next
+    End Sub
+
     ''' <summary>Waits until the shared connection to HOSTNAME is open.</summary>
     Protected Shared Sub WaitOpen()
         Dim until As Date = Date.Now.AddSeconds(10)
@@ -96,26 +104,27 @@ Public MustInherit Class Harness
         Return Console.Show.Fixtures.Find(Function(f) f("number") = number.ToString())
     End Function
 
-    Protected Shared Function Received() As String
-        SyncLock Console.Show
-            Return String.Join(vbLf, Console.Received.ToArray())
+    Protected Shared Function Received(Optional ByVal s As Server = Nothing) As String
+        s = If(s, Console)
+        SyncLock s.Show
+            Return String.Join(vbLf, s.Received.ToArray())
         End SyncLock
     End Function
 
-    ''' <summary>Waits until the stand-in has applied a command line that contains text.</summary>
-    Protected Shared Sub WaitReceived(ByVal text As String)
-        Dim until As Date = Date.Now.AddSeconds(5)
-        While Not Received().Contains(text)
-            Assert.True(Date.Now < until, "the console did not receive " & text & " but: " & Received())
-            Thread.Sleep(10)
-        End While
+    ''' <summary>Waits until a stand-in has applied a command line that contains text.</summary>
+    Protected Shared Sub WaitReceived(ByVal text As String, Optional ByVal s As Server = Nothing)
+        WaitUntil(Function() Received(s).Contains(text), "the console did not receive " & text, s)
     End Sub
 
     ''' <summary>Waits until the last command line the stand-in applied is line.</summary>
     Protected Shared Sub WaitLast(ByVal line As String)
+        WaitUntil(Function() Received().EndsWith(line), "the console's last command is not " & line, Nothing)
+    End Sub
+
+    Private Shared Sub WaitUntil(ByVal done As Func(Of Boolean), ByVal failure As String, ByVal s As Server)
         Dim until As Date = Date.Now.AddSeconds(5)
-        While Not Received().EndsWith(line)
-            Assert.True(Date.Now < until, "the console's last command is not " & line & " in: " & Received())
+        While Not done()
+            Assert.True(Date.Now < until, failure & " but: " & Received(s))
             Thread.Sleep(10)
         End While
     End Sub

@@ -16,6 +16,14 @@ Public Class PanelTests
         Return panel
     End Function
 
+    ''' <summary>Places the panel, presses a view button and waits for the connection.</summary>
+    Private Function OpenView(Of T)(ByVal button As String, ByVal name As String) As T
+        Dim panel As RFUPanel = Place()
+        Press(CType(Field(panel, button), Control))
+        WaitOpen()
+        Return View(Of T)(panel, name)
+    End Function
+
     Private Shared Function View(Of T)(ByVal panel As RFUPanel, ByVal name As String) As T
         Return CType(Field(panel, name), T)
     End Function
@@ -26,10 +34,7 @@ Public Class PanelTests
 
     <Fact>
     Public Sub Job12_PanelLoadsAddressAndGridFromRegistryAndOpensOnSetup()
-        Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(RegKey)
-        key.SetValue("IPaddress", "127.0.0.2")
-        key.SetValue("GridWidth", "4")
-        key.SetValue("GridHeight", "3")
+        Store("IPaddress", "127.0.0.2", "GridWidth", "4", "GridHeight", "3")
         Dim panel As RFUPanel = Place()
         Assert.Equal("127.0.0.2", panel.ConsoleUrl)
         Assert.Equal({4, 3}, {panel.ChannelGridNumAcross, panel.ChannelGridNumDown})
@@ -53,10 +58,7 @@ Public Class PanelTests
 
     <Fact>
     Public Sub Job14_KeypadSetsLevelsCapturesOutputsAndRecords()
-        Dim panel As RFUPanel = Place()
-        Dim pad As ChannelKeys = View(Of ChannelKeys)(panel, "ChKeys")
-        Press(panel.ChanButton)
-        WaitOpen()
+        Dim pad As ChannelKeys = OpenView(Of ChannelKeys)("ChanButton", "ChKeys")
         Keys(pad, "2", "@", "6", "Enter")
         WaitReceived("HC.SetLevel('','60%')")
         Assert.Equal("60", Fixture(2)("intensity"))
@@ -80,12 +82,8 @@ Public Class PanelTests
 
     <Fact>
     Public Sub Job15_GridShowsAPageOfFixturesOrOutputs()
-        Dim panel As RFUPanel = Place()
-        panel.ChannelGridNumAcross = 4
-        panel.ChannelGridNumDown = 2
-        Dim grid As ChannelGrid = View(Of ChannelGrid)(panel, "ChGrid")
-        Press(panel.GridButton)
-        WaitOpen()
+        Store("GridWidth", "4", "GridHeight", "2")
+        Dim grid As ChannelGrid = OpenView(Of ChannelGrid)("GridButton", "ChGrid")
         Fixture(1)("intensity") = "45"
         CallOn(grid, "DoGridTimer")
         Assert.Equal({"32769", "45"}, {grid.ChanNumbers(0), grid.ChanLevels(0)})
@@ -107,10 +105,7 @@ Public Class PanelTests
 
     <Fact>
     Public Sub Job16_CuesViewListsAndGoes_LockIconToggles()
-        Dim panel As RFUPanel = Place()
-        Dim cues As CuePanel = View(Of CuePanel)(panel, "CuesPanel")
-        Press(panel.CueButton)
-        WaitOpen()
+        Dim cues As CuePanel = OpenView(Of CuePanel)("CueButton", "CuesPanel")
         CallOn(cues, "DoCueTimer", 0)
         CallOn(cues, "DoCueTimer", 1)
         Assert.Equal(4, Field(cues, "lsvCues").Items.Count)
@@ -130,10 +125,7 @@ Public Class PanelTests
 
     <Fact>
     Public Sub Job17_LooksViewShowsNamesAndFades()
-        Dim panel As RFUPanel = Place()
-        Dim looks As LooksPanel = View(Of LooksPanel)(panel, "LooksPnl")
-        Press(panel.LooksButton)
-        WaitOpen()
+        Dim looks As LooksPanel = OpenView(Of LooksPanel)("LooksButton", "LooksPnl")
         CallOn(looks, "DoSubTimer", 0)
         CallOn(looks, "DoSubTimer", 1)
         Dim name1 As Label = Field(looks, "lblSubTxt1")
@@ -149,10 +141,7 @@ Public Class PanelTests
 
     <Fact>
     Public Sub Job18_CheckViewChecksAndFlashes()
-        Dim panel As RFUPanel = Place()
-        Dim check As FixtureChecker = View(Of FixtureChecker)(panel, "FixtureCheck")
-        Press(panel.CheckButton)
-        WaitOpen()
+        Dim check As FixtureChecker = OpenView(Of FixtureChecker)("CheckButton", "FixtureCheck")
         CallOn(check, "DoCheckTimer", 0)
         Keys(check, "Clear", "2")
         Assert.Equal("12", Field(check, "txtFixture").Text)

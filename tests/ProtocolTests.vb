@@ -30,7 +30,7 @@ Public Class ProtocolTests
 
     <Fact>
     Public Sub TelnetGet_TakesOnlyAFramedReply_AndReadsAnEmptyFieldAsNothing()
-        Dim fake As TcpListener = AnswerEveryQueryWith("3.2.1")
+        Dim fake As TcpListener = AnswerEveryQueryWith("'system'>3.2.145")
         Try
             HOSTNAME = "127.0.0.3"
             WaitOpen()
