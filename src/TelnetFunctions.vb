@@ -390,22 +390,20 @@ Public Class TelnetFunctions
 		Dim txt As String
 
 		' The list starts one below rangeStart and includes rangeEnd. rangeStart=1 and rangeEnd=4
-		' send "0,1,2,3,4".
+		' send "0,1,2,3,4", 5 and 5 send "4,5", and 5 and 4 send "4".
 		Dim i As Integer = rangeStart - 1
 		Dim step_val As Integer
 
-		If rangeStart < rangeEnd Then
+		If rangeStart <= rangeEnd Then
 			step_val = 1
 		Else
 			step_val = -1
 		End If
 		txt = i.ToString()
-		i += step_val
 		While i <> rangeEnd
-			txt = (txt + ("," + i.ToString()))
 			i = (i + step_val)
+			txt = (txt + ("," + i.ToString()))
 		End While
-		txt = txt + "," + i.ToString()
 
 		r = New Hashtable()
 		r.Clear()
@@ -427,7 +425,8 @@ Public Class TelnetFunctions
 		rangeStart = rangeStart And &HFFFFFF
 		rangeEnd = rangeEnd And &HFFFFFF
 
-		' Unlike QueryChannel, this list starts at rangeStart itself. 3 to 6 sends "3,4,5,6".
+		' Unlike QueryChannel, this list starts at rangeStart itself. 3 to 6 sends "3,4,5,6", and 3
+		' to 3 sends "3".
 		Dim i As Integer = rangeStart
 		Dim step_val As Integer
 		Dim txt As String
@@ -440,12 +439,10 @@ Public Class TelnetFunctions
 			step_val = -1
 		End If
 		txt = i.ToString()
-		i += step_val
 		While i <> rangeEnd
-			txt = (txt + ("," + i.ToString()))
 			i = (i + step_val)
+			txt = (txt + ("," + i.ToString()))
 		End While
-		txt = txt + "," + i.ToString()
 
 		res = New Hashtable()
 

@@ -60,6 +60,12 @@ Public Class ProtocolTests
 
         r = QueryChannel(0, 4, 1, New ArrayList From {"Handle"})
         Assert.Equal(New Object() {"32773", "32771", "32770"}, r("Handle").ToArray())
+
+        ' A one-fixture range, and a start one above the end.
+        r = QueryChannel(0, 5, 5, New ArrayList From {"Handle"})
+        Assert.Equal(New Object() {"32774", "32775"}, r("Handle").ToArray())
+        r = QueryChannel(0, 5, 4, New ArrayList From {"Handle"})
+        Assert.Equal(New Object() {"32774"}, r("Handle").ToArray())
     End Sub
 
     <Fact>
@@ -68,6 +74,8 @@ Public Class ProtocolTests
         Console.Show.Captured(4) = 50
         Dim r As Hashtable = QueryOutput(0, &H9000003, &H9000006, New ArrayList From {"Value"})
         Assert.Equal(New Object() {0, 50, 0, 0}, r("Value").ToArray())
+        r = QueryOutput(0, 4, 4, New ArrayList From {"Value"})
+        Assert.Equal(New Object() {50}, r("Value").ToArray())
     End Sub
 
     <Fact>

@@ -97,10 +97,12 @@ Public Class Show
         Dim cat As String = Unquote(args(0))
         Dim selectors As New List(Of String)
         Dim props As New List(Of String)
+        Dim quoted As Boolean
         For Each a As String In args.GetRange(1, args.Count - 1)
             Dim u As String = Unquote(a)
             If props.Count = 0 AndAlso (Not a.StartsWith("'") OrElse u = "*" OrElse u.StartsWith("#") OrElse (u <> "" AndAlso Char.IsDigit(u(0)))) Then
                 selectors.Add(u)
+                quoted = a.StartsWith("'")
             Else
                 props.Add(u.ToLowerInvariant())
             End If
@@ -108,7 +110,7 @@ Public Class Show
         Dim parent As String = If(selectors.Count = 2, selectors(0), Nothing)
         Dim item As String = If(selectors.Count = 0, Nothing, selectors(selectors.Count - 1))
         Dim values As New List(Of String)
-        For Each it As ShowItem In Choose(cat, parent, item)
+        For Each it As ShowItem In Choose(cat, parent, item, quoted)
             For Each p As String In props
                 values.Add(Value(cat, it, p))
             Next
@@ -116,7 +118,7 @@ Public Class Show
         Return args(0) & ">" & String.Join(vbTab, values.ToArray()) & "<"
     End Function
 
-    Private Function Choose(ByVal cat As String, ByVal parent As String, ByVal item As String) As List(Of ShowItem)
+    Private Function Choose(ByVal cat As String, ByVal parent As String, ByVal item As String, ByVal quoted As Boolean) As List(Of ShowItem)
         Dim pool As New List(Of ShowItem)
         Select Case cat
             Case "system"
@@ -138,9 +140,9 @@ Public Class Show
             Dim range() As String = item.Substring(1).Split("/"c)
             Dim low As Integer = Integer.Parse(range(0)), high As Integer = Integer.Parse(range(range.Length - 1))
             chosen = pool.FindAll(Function(f) CInt(f("number")) >= low AndAlso CInt(f("number")) <= high)
-        ElseIf item.Contains(",") Then
-            ' A list names fixtures by their 0-based position among the patched ones, and outputs
-            ' by number.
+        ElseIf quoted Then
+            ' A quoted list of one number or more names fixtures by their 0-based position among
+            ' the patched ones, and outputs by number; an unquoted number is a handle.
             For Each n As String In item.Split(","c)
                 Dim k As Integer = Integer.Parse(n)
                 If cat = "fixture" Then
