@@ -174,9 +174,9 @@ Public Class FixtureChecker
                 If chkAutoAdv.Checked Then
                     AdvanceCnt += 1
                     ' Each count is one slot-0 pass, which is six 200 ms ticks. The default index
-                    ' 1 gives a limit of 2, so Next fires every 12 ticks. The test is equality, so
-                    ' the limit must come from the same index the count was built against.
-                    If AdvanceCnt = AdvanceLimit(cboAdvTime.SelectedIndex) Then
+                    ' 1 gives a limit of 2, so Next fires every 12 ticks. A shorter time chosen
+                    ' after the count has passed its limit advances on the next pass.
+                    If AdvanceCnt >= AdvanceLimit(cboAdvTime.SelectedIndex) Then
                         AdvanceCnt = 0
                         btnkNext_Click(Nothing, Nothing)
                     End If
@@ -213,10 +213,11 @@ Public Class FixtureChecker
         ' index 3 ("80%") sends Level(4) = 80.
         Dim Level As Integer() = {0, 20, 40, 60, 80, 100}
         txtFixture.SelectAll()
-        ' Numbers below 1 or above 1024 become 1, so stepping past 1024 wraps back to fixture 1.
+        ' Numbers below 1 or above 1024, and an empty or non-numeric box, become 1, so stepping
+        ' past 1024 wraps back to fixture 1.
         If CheckDown Then
             'Turn on the fixture
-            If txtFixture.Text < 1 Or txtFixture.Text > 1024 Then
+            If Not IsNumeric(txtFixture.Text) OrElse txtFixture.Text < 1 OrElse txtFixture.Text > 1024 Then
                 'make sure that number is valid
                 txtFixture.Text = "1"
             End If
@@ -240,10 +241,11 @@ Public Class FixtureChecker
 
     Private Sub btnkNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChkNext.Click
 
-        If txtFixture.Text = "" Then
+        If Not IsNumeric(txtFixture.Text) Then
             txtFixture.Text = 1
         End If
-        ' With a string operand VB adds numerically, so "5" becomes "6". An empty box becomes 2.
+        ' With a string operand VB adds numerically, so "5" becomes "6". An empty or non-numeric
+        ' box becomes 2.
         txtFixture.Text += 1
 
         If Not ActiveFixtures Is Nothing Then
@@ -263,8 +265,8 @@ Public Class FixtureChecker
     End Sub
 
     Private Sub btnChkPre_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChkPre.Click
-        ' At 1 nothing happens and no command is sent.
-        Dim Fxnum As Integer = txtFixture.Text
+        ' At 1, or with an empty or non-numeric box, nothing happens and no command is sent.
+        Dim Fxnum As Integer = Val(txtFixture.Text)
         If Fxnum > 1 Then
             Fxnum -= 1
 
@@ -328,7 +330,7 @@ Public Class FixtureChecker
         txtFlashFix.SelectAll()
         If FlFixDown = True Then
             ' The same 1 to 1024 rule as the check tab, so Next from 1024 wraps to 1.
-            If txtFlashFix.Text < 1 Or txtFlashFix.Text > 1024 Then
+            If Not IsNumeric(txtFlashFix.Text) OrElse txtFlashFix.Text < 1 OrElse txtFlashFix.Text > 1024 Then
                 'make sure that number is valid
                 txtFlashFix.Text = "1"
             End If
@@ -345,7 +347,7 @@ Public Class FixtureChecker
 
     Private Sub btnFlFixPrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFlFixPrev.Click
         ' Same stepping rules as btnChkPre_Click, but against txtFlashFix.
-        Dim Fxnum As Integer = txtFlashFix.Text
+        Dim Fxnum As Integer = Val(txtFlashFix.Text)
         If Fxnum > 1 Then
             Fxnum -= 1
 
@@ -365,7 +367,7 @@ Public Class FixtureChecker
 
     Private Sub btnFlFixNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFlFixNext.Click
 
-        If txtFlashFix.Text = "" Then
+        If Not IsNumeric(txtFlashFix.Text) Then
             txtFlashFix.Text = 1
         End If
         ' Same numeric addition and active-list search as btnkNext_Click.
@@ -410,7 +412,7 @@ Public Class FixtureChecker
 
         txtFlashOutput.SelectAll()
         If FlOutDown = True Then
-            If txtFlashOutput.Text < 1 Or txtFlashOutput.Text > 1024 Then
+            If Not IsNumeric(txtFlashOutput.Text) OrElse txtFlashOutput.Text < 1 OrElse txtFlashOutput.Text > 1024 Then
                 'make sure that number is valid
                 txtFlashOutput.Text = "1"
             End If
@@ -430,7 +432,7 @@ Public Class FixtureChecker
     ''' </summary>
     Private Sub btnFlOutPrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFlOutPrev.Click
         'decrement the fixture text value unless we are at the lowest
-        If txtFlashOutput.Text > 1 Then
+        If IsNumeric(txtFlashOutput.Text) AndAlso txtFlashOutput.Text > 1 Then
             txtFlashOutput.Text -= 1
             FlOutDown = True
             DisplayFlOutButtonText()
@@ -439,6 +441,9 @@ Public Class FixtureChecker
 
     Private Sub btnFlOutNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFlOutNext.Click
         ' There is no upper check here. DisplayFlOutButtonText turns 1025 back into 1.
+        If Not IsNumeric(txtFlashOutput.Text) Then
+            txtFlashOutput.Text = 1
+        End If
         txtFlashOutput.Text += 1
         FlOutDown = True
         DisplayFlOutButtonText()

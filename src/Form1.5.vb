@@ -787,7 +787,8 @@ Partial Public Class Form1
                 If CheckDown Then
                     If chkAutoAdv.Checked Then
                         AdvanceCnt += 1
-                        If AdvanceCnt = itemADvTime(cboAdvTime.SelectedIndex) Then
+                        ' A shorter time chosen after the count has passed it advances at once.
+                        If AdvanceCnt >= itemADvTime(cboAdvTime.SelectedIndex) Then
                             AdvanceCnt = 0
                             btnkNext_Click(Nothing, Nothing)
                         End If
@@ -827,8 +828,9 @@ Partial Public Class Form1
         startValue(5) = 100
         txtFixture.SelectAll()
         If CheckDown Then
-            ' Fixture numbers outside 1 to 1024 are reset to 1 before anything is sent.
-            If txtFixture.Text < 1 Or txtFixture.Text > 1024 Then
+            ' Fixture numbers outside 1 to 1024, and an empty or non-numeric box, are reset to 1
+            ' before anything is sent.
+            If Not IsNumeric(txtFixture.Text) OrElse txtFixture.Text < 1 OrElse txtFixture.Text > 1024 Then
                 txtFixture.Text = "1"
             End If
             txtFixture.BackColor = Color.Black

@@ -11,11 +11,10 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
     'DECLARE CONTROLS MANUALLY
 
     Private Sub btnkNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChkNext.Click
-        ' A blank box counts as 1, so the first Next from blank lands on 2 or on the first active
-        ' fixture above it.
-        If txtFixture.Text = "" Then txtFixture.Text = 1
+        ' A blank or non-numeric box counts as 1, so the first Next from it lands on 2 or on the
+        ' first active fixture above it.
+        If Not IsNumeric(txtFixture.Text) Then txtFixture.Text = 1
         ' VB converts the text to a number, adds one and stores the result back as text.
-        ' Non-numeric text throws InvalidCastException here.
         txtFixture.Text += 1
 
         Dim fix As Integer
@@ -35,9 +34,9 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
         DisplayCheckButtonText()
     End Sub
     Private Sub btnChkPre_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChkPre.Click
-        ' CInt throws on blank or non-numeric text. A value of 1 or less leaves the box unchanged
+        ' Val reads blank or non-numeric text as 0. A value of 1 or less leaves the box unchanged
         ' and sends nothing.
-        Dim fix As Integer = CInt(txtFixture.Text)
+        Dim fix As Integer = Val(txtFixture.Text)
         If fix > 1 Then
             fix -= 1
             If (ActiveFixtures IsNot Nothing) Then
@@ -89,9 +88,9 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
     Private Sub DisplayFlFixButtonText()
         txtFlashFix.SelectAll()
         If FlFixDown = True Then
-            ' Both comparisons convert the text to a number, and Or evaluates both. Anything
-            ' outside 1 to 1024 falls back to 1.
-            If txtFlashFix.Text < 1 Or txtFlashFix.Text > 1024 Then
+            ' Both comparisons convert the text to a number once it is numeric. An empty or
+            ' non-numeric box, or anything outside 1 to 1024, falls back to 1.
+            If Not IsNumeric(txtFlashFix.Text) OrElse txtFlashFix.Text < 1 OrElse txtFlashFix.Text > 1024 Then
                 txtFlashFix.Text = "1"
             End If
             txtFlashFix.BackColor = Color.Black
@@ -106,7 +105,7 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
         End If
     End Sub
     Private Sub btnFlFixPrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFlFixPrev.Click
-        Dim fix As Integer = CInt(txtFlashFix.Text)
+        Dim fix As Integer = Val(txtFlashFix.Text)
         If fix > 1 Then
             fix -= 1
             If (ActiveFixtures IsNot Nothing) Then
@@ -123,7 +122,7 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
         End If
     End Sub
     Private Sub btnFlFixNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFlFixNext.Click
-        If txtFlashFix.Text = "" Then txtFlashFix.Text = 1
+        If Not IsNumeric(txtFlashFix.Text) Then txtFlashFix.Text = 1
         txtFlashFix.Text += 1
 
         Dim fix As Integer
@@ -155,7 +154,7 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
     Private Sub DisplayFlOutButtonText()
         txtFlashOutput.SelectAll()
         If FlOutDown = True Then
-            If txtFlashOutput.Text < 1 Or txtFlashOutput.Text > 1024 Then
+            If Not IsNumeric(txtFlashOutput.Text) OrElse txtFlashOutput.Text < 1 OrElse txtFlashOutput.Text > 1024 Then
                 txtFlashOutput.Text = "1"
             End If
             txtFlashOutput.BackColor = Color.Black
@@ -170,7 +169,7 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
     End Sub
     Private Sub btnFlOutPrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFlOutPrev.Click
         ' Outputs step by exactly one and skip the active-fixture lookup used for channels.
-        If txtFlashOutput.Text > 1 Then
+        If IsNumeric(txtFlashOutput.Text) AndAlso txtFlashOutput.Text > 1 Then
             txtFlashOutput.Text -= 1
             FlOutDown = True
             DisplayFlOutButtonText()
@@ -179,6 +178,7 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
     Private Sub btnFlOutNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFlOutNext.Click
         ' There is no upper check here. Past 1024 the display routine resets to 1, so 1024 steps
         ' to 1025 and then shows 1.
+        If Not IsNumeric(txtFlashOutput.Text) Then txtFlashOutput.Text = 1
         txtFlashOutput.Text += 1
         FlOutDown = True
         DisplayFlOutButtonText()

@@ -259,6 +259,23 @@ Public Class Form1Tests
         Tick(f, f.tabPageChan)
         WaitLast("HC.FlashFixture('0');")
         Assert.Equal({0, 0}, {Console.Show.FlashedFixture, Console.Show.FlashedOutput})
+
+        ' An emptied box: Previous does nothing, Check, Flash and Next start from 1.
+        Tick(f, f.TabPageCheck)
+        f.tabCheck.SelectedIndex = 0
+        f.txtFixture.Text = ""
+        Press(f.btnChkPre)
+        Press(f.btnFixON)
+        Assert.Equal("1", f.txtFixture.Text)
+        f.txtFlashFix.Text = ""
+        Press(f.btnFlFixPrev)
+        Press(f.btnFlFixFlash)
+        Assert.Equal("1", f.txtFlashFix.Text)
+        f.txtFlashOutput.Text = ""
+        Press(f.btnFlOutPrev)
+        Press(f.btnFlOutNext)
+        Assert.Equal("2", f.txtFlashOutput.Text)
+        WaitLast("HC.FlashOutput('2');")
     End Sub
 
     <Fact>

@@ -159,6 +159,27 @@ Public Class PanelTests
         Field(check, "tabCheck").SelectedIndex = 1
         WaitLast("HC.FlashFixture('0');")
         Assert.Equal(0, Console.Show.FlashedOutput)
+
+        ' An emptied box: Previous does nothing, Check and Next start from 1.
+        Field(check, "tabCheck").SelectedIndex = 0
+        Field(check, "txtFixture").Text = ""
+        Press(Field(check, "btnChkPre"))
+        Press(Field(check, "btnFixON"))
+        Assert.Equal("1", Field(check, "txtFixture").Text)
+        ' A shorter advance time chosen after the count has passed it still advances.
+        Field(check, "chkAutoAdv").Checked = True
+        Field(check, "cboAdvTime").SelectedIndex = 2
+        CallOn(check, "DoCheckTimer", 0)
+        CallOn(check, "DoCheckTimer", 0)
+        Field(check, "cboAdvTime").SelectedIndex = 0
+        CallOn(check, "DoCheckTimer", 0)
+        Assert.Equal("2", Field(check, "txtFixture").Text)
+        Field(check, "tabCheck").SelectedIndex = 2
+        Field(check, "txtFlashOutput").Text = ""
+        Press(Field(check, "btnFlOutPrev"))
+        Press(Field(check, "btnFlOutNext"))
+        Assert.Equal("2", Field(check, "txtFlashOutput").Text)
+        WaitLast("HC.FlashOutput('2');")
     End Sub
 
     <Fact>
