@@ -222,11 +222,11 @@ Public Class ChannelKeys
         s = s.Replace("+", " ")
         ' The trailing space appended above guarantees IndexOf finds a separator. Only the first
         ' channel of an expression is kept, so "12/20" gives 12. A leading "-" leaves an empty
-        ' string, which becomes -1 below.
+        ' string, and the record prompt leaves "Record", which become -1 below.
         s = s.Substring(0, s.IndexOf(" "))
         ' -1 means no channel is displayed. The timer then hides the level label and polls channel
         ' 0.
-        If (s = "" Or s = "0") Then s = "-1"
+        If (Not IsNumeric(s) Or s = "0") Then s = "-1"
 
         iDispChan = Convert.ToInt32(s)
         bClearNext = True
@@ -415,10 +415,6 @@ Public Class ChannelKeys
                     txtChan.Text = ""
                     iLastChan = 0
                 End If
-                TelnetFunctions.SendChanRelease()
-                bClearNext = True
-                txtChan.Text = ""
-                iLastChan = 0
             Case "Enter"
                 If bIsRecordMode > 0 Then
                     ' Record modes: 1 means Record was pressed, 2 means Look chosen, 3 means Cue
@@ -454,8 +450,10 @@ Public Class ChannelKeys
                 ElseIf boolIsOutputMode Then
                     TelnetFunctions.SendOutputCapture(txtChan.Text, txtChanLev.Text)
                     bClearNext = True
-                ElseIf txt_pt Is txtChan Then
+                ElseIf txt_pt Is txtChan OrElse Not IsNumeric(txtChanLev.Text) Then
                     'sendchansel
+                    ' With no level typed after @, Enter selects the channels again and sends no
+                    ' level.
                     TelnetFunctions.SendChanSel(txtChan.Text)
                     DisplayCurrent()
                 Else

@@ -426,8 +426,9 @@ Partial Public Class Form1
                     ' Dimmer Mode Active Cancle Dimmer mode mode and dont record value
                     boolIsOutputMode = False
 
-                ElseIf txt_pt Is txtChan Then
-
+                ElseIf txt_pt Is txtChan OrElse Not IsNumeric(txtChanLev.Text) Then
+                    ' With no level typed after @, Enter selects the channels again and sends no
+                    ' level.
                     SendChanSel(txtChan.Text)
                     DisplayCurrent()
                 Else
@@ -555,9 +556,9 @@ Partial Public Class Form1
 
         strTemp = strTemp.Substring(0, strTemp.IndexOf(" "))
 
-        ' An empty entry or channel 0 becomes -1, the "nothing displayed" value that DoChanTimer
-        ' checks.
-        If strTemp = "" Or strTemp = "0" Then
+        ' An empty entry, the record prompt ("Record") or channel 0 becomes -1, the "nothing
+        ' displayed" value that DoChanTimer checks.
+        If Not IsNumeric(strTemp) Or strTemp = "0" Then
             strTemp = "-1"
         End If
 

@@ -90,6 +90,11 @@ Public Class Form1Tests
         Assert.Equal("1", f.txtChan.Text)
         Keys(f.panChan, "Clear")
         Assert.Equal("", f.txtChan.Text)
+
+        ' Enter after @ with no level typed selects again and sends no level.
+        Keys(f.panChan, "2", "@", "Enter")
+        WaitLast("HC.Select('2');")
+        Assert.DoesNotContain("'%'", Received())
         f.Close()
     End Sub
 
@@ -131,6 +136,10 @@ Public Class Form1Tests
         Assert.Equal("Record", f.txtChan.Text)
         Keys(f.panChan, "<")
         Assert.Equal("", f.txtChan.Text)
+
+        ' @ while the box shows the record prompt leaves the record going.
+        Keys(f.panChan, "Rec", "Cue", "@", "8", "Enter")
+        WaitReceived("HC.RecordCue( 'Main',8 )")
     End Sub
 
     <Fact>

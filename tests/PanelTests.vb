@@ -78,6 +78,13 @@ Public Class PanelTests
         Keys(pad, "7", "Rel")
         WaitReceived("HC.OutputRelease( 7 )")
         Assert.Equal(0, Console.Show.OutputValue(7))
+
+        ' Rel releases once, and not the fixtures in output mode; Enter after @ with no level
+        ' and @ in record mode keep the keypad going.
+        Keys(pad, "Output", "Rel", "2", "@", "Enter", "Rec", "Cue", "@", "4", "Enter")
+        WaitReceived("HC.RecordCue( 'Chase',4 )")
+        Assert.Equal(1, Received().Split(CChar(vbLf)).Count(Function(l) l = "HC.ReleaseAll()"))
+        Assert.DoesNotContain("'%'", Received())
     End Sub
 
     <Fact>
