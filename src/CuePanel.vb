@@ -292,8 +292,8 @@ Public Class CuePanel
     Private Sub CueGoToH(ByVal sender As Object, ByVal e As System.EventArgs)
 
         ' cueHandles is indexed by cue row position, so it stays valid only while lsvCues rows
-        ' match the last query.
-        If lsvCues.SelectedIndices.Count <> 0 Then
+        ' match the last query. With no playback selected nothing is sent.
+        If lsvCues.SelectedIndices.Count <> 0 AndAlso lsvPlayBacks.SelectedIndices.Count <> 0 Then
             TelnetFunctions.SendCueGoTo(CInt(CueListHandles(CInt(lsvPlayBacks.SelectedIndices(0)))), CInt(cueHandles(CInt(lsvCues.SelectedIndices(0)))), False)
         End If
 
@@ -301,7 +301,7 @@ Public Class CuePanel
 
     Private Sub CueGotoR(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        If lsvCues.SelectedIndices.Count <> 0 Then
+        If lsvCues.SelectedIndices.Count <> 0 AndAlso lsvPlayBacks.SelectedIndices.Count <> 0 Then
             ' The final argument is the only difference from the plain Goto button.
             TelnetFunctions.SendCueGoTo(CInt(CueListHandles(CInt(lsvPlayBacks.SelectedIndices(0)))), CInt(cueHandles(CInt(lsvCues.SelectedIndices(0)))), True)
         End If

@@ -355,7 +355,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub CueGoToH(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        If lsvCues.SelectedIndices.Count <> 0 Then
+        If lsvCues.SelectedIndices.Count <> 0 AndAlso lsvPlaybacks.SelectedIndices.Count <> 0 Then
             ' The third argument is False for Goto and True for Goto-Run. The cue handle comes
             ' from the row in cueHandles that matches the selected cue.
             TelnetFunctions.SendCueGoTo(CueListHandles(lsvPlaybacks.SelectedIndices(0)), CInt(cueHandles(lsvCues.SelectedIndices(0))), False)
@@ -364,7 +364,7 @@ Partial Public Class Form1
 
     End Sub
     Private Sub CueGotoR(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        If lsvCues.SelectedIndices.Count <> 0 Then
+        If lsvCues.SelectedIndices.Count <> 0 AndAlso lsvPlaybacks.SelectedIndices.Count <> 0 Then
             TelnetFunctions.SendCueGoTo(CueListHandles(lsvPlaybacks.SelectedIndices(0)), CInt(cueHandles(lsvCues.SelectedIndices(0))), True)
         End If
 

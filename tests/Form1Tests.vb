@@ -194,6 +194,11 @@ Public Class Form1Tests
         WaitReceived("HC.CueListRelease('Main');")
         Assert.Null(main.Current)
 
+        ' Goto with a cue row but no playback selected sends nothing.
+        f.lsvPlaybacks.Items(0).Selected = False
+        Keys(f.panCue, "Goto", "Goto-Run")
+        WaitLast("HC.CueListRelease('Main');")
+
         Assert.True(CBool(Field(f, "bolScrollLock")))
         Press(f.pxbLock)
         Assert.False(CBool(Field(f, "bolScrollLock")))

@@ -121,6 +121,13 @@ Public Class PanelTests
         CallOn(cues, "DoCueTimer", 0)
         Assert.Equal("1 Preset", Field(cues, "lsvPlayBacks").Items(0).SubItems(1).Text)
 
+        ' Goto with a cue row but no playback selected sends nothing.
+        Field(cues, "lsvPlayBacks").Items(0).Selected = False
+        Field(cues, "lsvCues").Items(1).Selected = True
+        Press(Field(cues, "bntCueGotoH"))
+        Press(Field(cues, "bntCueGotoR"))
+        Assert.DoesNotContain("Goto", Received())
+
         Dim lock As PictureBox = Field(cues, "pxbLock")
         Assert.Same(cues, lock.Parent)
         Assert.NotNull(lock.Image)
