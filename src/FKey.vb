@@ -83,9 +83,9 @@ Public Class FKey
     '/***************** Methods *******************/
     '/*********************************************/
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
-        ' Type must first be set to a non-empty value, because the starting value "" never loads
-        ' an image.
-        e.Graphics.DrawImage(imgBackImage, 0, 0)
+        ' Until Type is first set to a non-empty value no image is loaded, and no background is
+        ' drawn.
+        If imgBackImage IsNot Nothing Then e.Graphics.DrawImage(imgBackImage, 0, 0)
         Dim ftTextFont As Font
         Dim size As SizeF
         If strKeyNum.Length > 0 Then

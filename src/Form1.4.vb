@@ -711,7 +711,8 @@ Partial Public Class Form1
                         LookListHandles.Add(lngLookListHandles(I))
                     End If
                 Next
-                cboSubPage.SelectedIndex = 0
+                ' A list of only predefined pages, or none, leaves the combo empty.
+                If cboSubPage.Items.Count > 0 Then cboSubPage.SelectedIndex = 0
 
 
             End If

@@ -16,9 +16,10 @@ Partial Public Class Form1
 
         If Not FkeyNames Is Nothing Then
             ' If the next full page would run past the end, the start jumps to the last 12 keys.
-            ' For example, 30 names with start 12 give a start of 18, showing keys 19 to 30.
+            ' For example, 30 names with start 12 give a start of 18, showing keys 19 to 30. With
+            ' 12 names or fewer the start stays at 0.
             If iFkeyStart + 24 > FkeyNames.Count Then
-                iFkeyStart = FkeyNames.Count - 12
+                iFkeyStart = Math.Max(FkeyNames.Count - 12, 0)
             Else
                 iFkeyStart = iFkeyStart + 12
             End If

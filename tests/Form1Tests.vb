@@ -222,6 +222,12 @@ Public Class Form1Tests
         Tick(f, f.tabPageSub)
         Assert.Equal("7", CType(Field(f, "pot1"), MyPot).Text)
         Assert.Equal("", f.lblSubTxt1.Text)
+
+        ' A console whose look pages are all predefined leaves the combo empty.
+        Console.Show.LookPages(0)("predefined") = "true"
+        Tick(f, f.tabPageChan)
+        Tick(f, f.tabPageSub)
+        Assert.Equal(0, f.cboSubPage.Items.Count)
     End Sub
 
     <Fact>
@@ -238,6 +244,13 @@ Public Class Form1Tests
         Press(key1)
         Assert.Contains("HC.VariableSet( 'Effects', 1 , 1)" & vbLf & "HC.VariableSet( 'Effects', 1 , 0)", Received())
         Assert.Equal("0", Console.Show.VariablePages(0).Children(0)("value"))
+
+        ' With fewer than twelve variables, >> stays on the first key; a key not yet typed paints.
+        Press(f.btnFkeyForward)
+        Assert.Equal("Smoke", Field(key1, "strLabel"))
+        Using bmp As New Bitmap(48, 48), g As Graphics = Graphics.FromImage(bmp)
+            CallOn(New FKey(), "OnPaint", New PaintEventArgs(g, New Rectangle(0, 0, 48, 48)))
+        End Using
     End Sub
 
     <Fact>
