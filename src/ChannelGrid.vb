@@ -348,9 +348,9 @@ Public Class ChannelGrid
 
     Private Sub ChannelGrid_ParentChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.ParentChanged
         If Me.Parent IsNot Nothing Then
-            ' Takes the parent's visibility so the tick handler's Visible check follows the
-            ' parent.
-            Me.Visible = Me.Parent.Visible
+            ' Shows the grid in its new parent, so the tick handler's Visible check follows the
+            ' parent's visibility from then on, also for a parent that is not shown yet.
+            Me.Visible = True
         End If
     End Sub
 

@@ -152,6 +152,7 @@ Public Class MyButton
     ' half-drawn states.
     Dim bmpBuffer As New Bitmap(Width, Height)
     Dim grfGraphics As Graphics = Graphics.FromImage(bmpBuffer)
+    Dim brText As New SolidBrush(ForeColor)
 
     If Not ImageList Is Nothing Then
       ' An index past the image count draws no image, only the text.
@@ -170,7 +171,7 @@ Public Class MyButton
       ' spare height. E.g. height 40 with 15-pixel text puts them at y 5 and 20.
       If (Text.IndexOf("|") = -1) Then
         Dim szText As SizeF = grfGraphics.MeasureString(Text, Font)
-        grfGraphics.DrawString(Text, Font, New SolidBrush(ForeColor), _
+        grfGraphics.DrawString(Text, Font, brText, _
                                ((ClientSize.Width - szText.Width) / 2) + intTextOffset, _
                                ((ClientSize.Height - szText.Height) / 2) + bytDown)
 
@@ -178,19 +179,22 @@ Public Class MyButton
 
         Dim strLines As String = Text.Substring(0, Text.IndexOf("|"))
         Dim szText As SizeF = grfGraphics.MeasureString(strLines, Font)
-        grfGraphics.DrawString(strLines, Font, New SolidBrush(ForeColor), _
+        grfGraphics.DrawString(strLines, Font, brText, _
                                ((ClientSize.Width - szText.Width) / 2) + intTextOffset, _
                                ((ClientSize.Height - szText.Height) / 5) + bytDown)
 
         strLines = Text.Substring(Text.IndexOf("|") + 1)
         szText = grfGraphics.MeasureString(strLines, Font)
-        grfGraphics.DrawString(strLines, Font, New SolidBrush(ForeColor), _
+        grfGraphics.DrawString(strLines, Font, brText, _
                                ((ClientSize.Width - szText.Width) / 2) + intTextOffset, _
                                ((4 * (ClientSize.Height - szText.Height)) / 5) + bytDown)
       End If
     End If
 
     e.Graphics.DrawImage(bmpBuffer, 0, 0)
+    brText.Dispose()
+    grfGraphics.Dispose()
+    bmpBuffer.Dispose()
 
     MyBase.OnPaint(e)
   End Sub

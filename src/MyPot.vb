@@ -35,12 +35,19 @@ Public Class MyPot
     Public WriteOnly Property Height() As Integer
         Set(ByVal Value As Integer)
             MyBase.Height = Value
-            ' Leaves 60 pixels for arrows, handle overhang and text. CInt rounds half to even, so
-            ' Height 160 gives 9.5, which becomes 10. The mouse code divides by this, so Height
-            ' must be 71 or more to keep it at least 1.
-            bytTick = CInt((Value - 60) / 10 - 0.5)
         End Set
     End Property
+
+    ''' <summary>
+    ''' Any change of height, through Height, Size, Bounds, docking or anchoring, sets bytTick.
+    ''' </summary>
+    Protected Overrides Sub OnResize(ByVal e As EventArgs)
+        ' Leaves 60 pixels for arrows, handle overhang and text. CInt rounds half to even, so
+        ' Height 160 gives 9.5, which becomes 10. The mouse code divides by this, so Height
+        ' must be 71 or more to keep it at least 1.
+        bytTick = CInt((MyBase.Height - 60) / 10 - 0.5)
+        MyBase.OnResize(e)
+    End Sub
 
     Private bytLevel As Byte = 0
     ' Main property of control

@@ -108,6 +108,14 @@ Public Class PanelTests
         Press(Field(grid, "PageDownButton"))
         CallOn(grid, "DoGridTimer")
         Assert.Equal(New Object() {1, 45}, {grid.ChanNumbers(0), grid.ChanLevels(0)})
+
+        ' A grid placed on a form before the form is shown shows with it.
+        Dim form As New Form()
+        Dim alone As New ChannelGrid()
+        form.Controls.Add(alone)
+        form.Show()
+        Assert.True(alone.Visible)
+        form.Close()
     End Sub
 
     <Fact>
@@ -151,6 +159,12 @@ Public Class PanelTests
         CallOn(looks, "DoSubTimer", 2)
         WaitReceived("HC.LookFade('Stage','3',25);")
         Assert.Equal("25", Console.Show.LookPages(0).Children(2)("value"))
+
+        ' A fader sized through Size maps a press on its scale to the level there.
+        Dim pot As New MyPot()
+        pot.Size = New Size(24, 260)
+        CallOn(pot, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 130, 0))
+        Assert.Equal(50, CInt(pot.Level))
     End Sub
 
     <Fact>
