@@ -143,7 +143,7 @@ Public Class ChannelGrid
                             End Select
                     End Select
                 Case 1
-                    g.DrawRectangle(New Pen(Color.Red), iLeft, iTop, BoxWidth, BoxHeight)
+                    g.DrawRectangle(Pens.Red, iLeft, iTop, BoxWidth, BoxHeight)
 
                     ' With the low bits set to 1, the value &H1800 has no case of its own
                     ' here, so it goes on to the &H70 check.
@@ -167,18 +167,18 @@ Public Class ChannelGrid
                 Case 2
                     myE = Color.Red
                 Case 3 'Fail
-                    g.DrawRectangle(New Pen(Color.Red), iLeft, iTop, BoxWidth, BoxHeight)
-                    g.FillRectangle(New SolidBrush(Color.Red), iLeft, CSng(iTop + (BoxHeight / 2)), BoxWidth, CSng(BoxHeight / 2))
+                    g.DrawRectangle(Pens.Red, iLeft, iTop, BoxWidth, BoxHeight)
+                    g.FillRectangle(Brushes.Red, iLeft, CSng(iTop + (BoxHeight / 2)), BoxWidth, CSng(BoxHeight / 2))
                     myE = Color.White
             End Select
         Else
             ' In output mode the top half is filled blue and the level text keeps the default
             ' gray.
-            g.FillRectangle(New SolidBrush(Color.Blue), iLeft, iTop, BoxWidth, CSng(BoxHeight / 2))
+            g.FillRectangle(Brushes.Blue, iLeft, iTop, BoxWidth, CSng(BoxHeight / 2))
         End If
         FillerBrush = New SolidBrush(myE)
         tSize = g.MeasureString(chanNum, myF)
-        g.DrawString(chanNum.ToString, myF, New SolidBrush(Color.White), ((BoxWidth - tSize.Width) / 2) + iLeft, iTop + (BoxHeight / 8))
+        g.DrawString(chanNum.ToString, myF, Brushes.White, ((BoxWidth - tSize.Width) / 2) + iLeft, iTop + (BoxHeight / 8))
         tSize = g.MeasureString(chanLev, myF)
         ' A zero level whose state has low bits 0 and &H70 field &H30 is drawn blank instead
         ' of "0".
@@ -218,7 +218,7 @@ Public Class ChannelGrid
         Dim c As Integer
         r = 0
         c = 0
-        g.FillRectangle(New SolidBrush(Color.Black), 0, 0, Me.Width, Me.Height)
+        g.FillRectangle(Brushes.Black, 0, 0, Me.Width, Me.Height)
         ' Before any poll has filled the list, placeholder cells numbered from 1 with a zero
         ' level are drawn.
         If ChanLevelList.Count = 0 Then

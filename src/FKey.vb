@@ -92,12 +92,14 @@ Public Class FKey
             ftTextFont = New Font("system", 12, FontStyle.Bold)
             size = e.Graphics.MeasureString(strKeyNum, ftTextFont)
             ' This centres the number, e.g. a width of 60 and a text width of 20 gives x = 20.
-            e.Graphics.DrawString(strKeyNum, ftTextFont, New SolidBrush(Drawing.Color.DarkSlateGray), (ClientSize.Width - size.Width) / 2, (ClientSize.Height - size.Height) / 2)
+            e.Graphics.DrawString(strKeyNum, ftTextFont, Brushes.DarkSlateGray, (ClientSize.Width - size.Width) / 2, (ClientSize.Height - size.Height) / 2)
+            ftTextFont.Dispose()
         End If
         If strLabel.Length > 0 Then
             ftTextFont = New Font("system", 8, FontStyle.Regular)
             size = e.Graphics.MeasureString(strLabel, ftTextFont)
-            e.Graphics.DrawString(strLabel, ftTextFont, New SolidBrush(Drawing.Color.Black), (ClientSize.Width - size.Width) / 2, 3)
+            e.Graphics.DrawString(strLabel, ftTextFont, Brushes.Black, (ClientSize.Width - size.Width) / 2, 3)
+            ftTextFont.Dispose()
 
         End If
         MyBase.OnPaint(e)

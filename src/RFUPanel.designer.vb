@@ -21,7 +21,8 @@ Option Explicit On
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(RFUPanel))
         Me.FixturePanel = New System.Windows.Forms.Panel
         Me.GridPanel = New System.Windows.Forms.Panel
-        Me.ButtonImages = New System.Windows.Forms.ImageList
+        Me.components = New System.ComponentModel.Container
+        Me.ButtonImages = New System.Windows.Forms.ImageList(Me.components)
         Me.LooksButton = New RFU.MyButton
         Me.SetupButton = New RFU.MyButton
         Me.PatchButton = New RFU.MyButton

@@ -111,7 +111,7 @@ Public Class clsChannelGrid
                             End Select
                     End Select
                 Case 1 'Busy channel
-                    g.DrawRectangle(New Pen(Color.Red), iLeft + 3, iTop + 3, 40, 37)
+                    g.DrawRectangle(Pens.Red, iLeft + 3, iTop + 3, 40, 37)
                     Select Case (chanState And &H3800)
                         Case &H800 ' Tx_Lock
                             colText = Color.Yellow
@@ -132,21 +132,21 @@ Public Class clsChannelGrid
                 Case 2 'Mute channel
                     colText = Color.Red
                 Case 3 'Busy and Mute
-                    g.DrawRectangle(New Pen(Color.Red), iLeft + 3, iTop + 3, 40, 37)
+                    g.DrawRectangle(Pens.Red, iLeft + 3, iTop + 3, 40, 37)
                     ' The red fill sits behind the level text at iTop + 24, so that text is drawn
                     ' white.
-                    g.FillRectangle(New SolidBrush(Color.Red), iLeft + 3, iTop + 21, 40, 20)
+                    g.FillRectangle(Brushes.Red, iLeft + 3, iTop + 21, 40, 20)
                     colText = Color.White
             End Select
         Else
             'DoOne for the Download x,xxx.xx function
-            g.FillRectangle(New SolidBrush(Color.Blue), iLeft + 3, iTop + 3, 40, 20)
+            g.FillRectangle(Brushes.Blue, iLeft + 3, iTop + 3, 40, 20)
         End If
 
         ' colText stays gray when no case sets it, as in download mode.
         bruText = New SolidBrush(colText)
         WordSize = g.MeasureString(chanNum, regfont)
-        g.DrawString(chanNum.ToString, regfont, New SolidBrush(Color.White), (BLOCK_WIDTH - WordSize.Width) / 2 + iLeft, iTop + 5)
+        g.DrawString(chanNum.ToString, regfont, Brushes.White, (BLOCK_WIDTH - WordSize.Width) / 2 + iLeft, iTop + 5)
         WordSize = g.MeasureString(chanLev, regfont)
 
         'DoOne, for Gotolevel, implement blanking the USB/LSB/AM/FM
@@ -176,7 +176,7 @@ Public Class clsChannelGrid
         newg = Graphics.FromImage(img)
         iTop = 0
         iLeft = 0
-        newg.FillRectangle(New SolidBrush(Color.Black), 0, 0, Me.Width, Me.Height)
+        newg.FillRectangle(Brushes.Black, 0, 0, Me.Width, Me.Height)
 
         ' ChanLevels sets the tile count, so the other three lists need at least as many items or
         ' Item(c) throws.
