@@ -132,6 +132,7 @@ Public Class FixtureChecker
         txtFixture.BackColor = System.Drawing.Color.Black
         txtFixture.ForeColor = System.Drawing.Color.White
         btnFixON.Text = "Check"
+        CheckDown = False
 
         ' Zero is what the Off paths send, so this stops both output and channel flashes.
         TelnetFunctions.SendFlash(0, "Output")

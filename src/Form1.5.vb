@@ -749,6 +749,7 @@ Partial Public Class Form1
         txtFixture.BackColor = Color.Black
         txtFixture.ForeColor = Color.Orange
         btnFixON.Text = "Check"
+        CheckDown = False
         TelnetFunctions.SendFlash(0, nameForDimmers)
         TelnetFunctions.SendFlash(0, "Channel")
         txtFlashFix.BackColor = Color.White

@@ -260,6 +260,8 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
                 Return CType(regkey.GetValue("IPaddress"), String) 'returns Nothing if fails
             Catch ex As Exception
                 Return Nothing
+            Finally
+                regkey.Close()
             End Try
         End If
         Return Nothing
@@ -269,9 +271,9 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
         If Not regkey Is Nothing Then
             Try
                 regkey.SetValue("IPaddress", address)
-                regkey.Close()
             Catch ex As Exception
             End Try
+            regkey.Close()
         End If
     End Sub
     Private Sub tbxSetupIP_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbxSetupIP.GotFocus

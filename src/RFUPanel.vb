@@ -408,6 +408,7 @@ Public Class RFUPanel
             Catch ex As Exception
                 Keystring = Nothing
             End Try
+            RFUkey.Close()
         Else
             Keystring = Nothing
         End If
@@ -427,10 +428,10 @@ Public Class RFUPanel
         If (RFUkey IsNot Nothing) Then
             Try
                 RFUkey.SetValue(IP_REG_KEY, address)
-                RFUkey.Close()
             Catch ex As Exception
                 'Sometimes the register can't be written to
             End Try
+            RFUkey.Close()
         End If
     End Sub
 
@@ -453,6 +454,7 @@ Public Class RFUPanel
             Catch ex As Exception
                 Keystring = Nothing
             End Try
+            RFUkey.Close()
         Else
             Keystring = Nothing
         End If
@@ -473,12 +475,12 @@ Public Class RFUPanel
         If (RFUkey IsNot Nothing) Then
             Try
                 RFUkey.SetValue(key, val)
-                ' The key is closed only after a successful write. A write failure is ignored, so
-                ' the new setting applies only until restart.
-                RFUkey.Close()
             Catch ex As Exception
                 'Sometimes the register can't be written to
             End Try
+            ' The key is closed whether or not the write worked. A write failure is ignored, so
+            ' the new setting applies only until restart.
+            RFUkey.Close()
         End If
     End Sub
 #End Region
