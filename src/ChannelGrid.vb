@@ -276,7 +276,7 @@ Public Class ChannelGrid
             Try
                 ' Asks for one page, from LevelStart + 1 to LevelStart + width × height. For
                 ' example, LevelStart 200 on a 10 × 20 grid gives 201 to 400.
-                QueryStruct = TelnetFunctions.QueryChannel(&H800FFFFD, ((LevelStart + 1) And &HFFFFFFFF), ((LevelStart + GridWidth * GridHeight)) And &HFFFFFFFF, chanParameters)
+                QueryStruct = TelnetFunctions.QueryChannel(CHANNEL_RANGE_OFFSET, ((LevelStart + 1) And &HFFFFFFFF), ((LevelStart + GridWidth * GridHeight)) And &HFFFFFFFF, chanParameters)
                 If QueryStruct.Item("State") IsNot Nothing AndAlso _
                    QueryStruct.Item("MLHandle") IsNot Nothing AndAlso _
                    QueryStruct.Item("Handle") IsNot Nothing AndAlso _
@@ -309,7 +309,7 @@ Public Class ChannelGrid
             Dim QueryStruct As Hashtable
             Dim index As Integer
             Try
-                QueryStruct = TelnetFunctions.QueryOutput(&H1C0FFFFE, ((MaskHandle Or (LevelStart + 1)) And &HFFFFFFFF), ((MaskHandle Or (LevelStart + GridWidth * GridHeight))) And &HFFFFFFFF, chanParameters)
+                QueryStruct = TelnetFunctions.QueryOutput(DMX_OUTPUT_RANGE, ((MaskHandle Or (LevelStart + 1)) And &HFFFFFFFF), ((MaskHandle Or (LevelStart + GridWidth * GridHeight))) And &HFFFFFFFF, chanParameters)
                 ' Only values are polled for outputs. States and handles are filled with zeros
                 ' and numbers are counted from LevelStart + 1, so all four lists stay the same
                 ' length, as OnPaint requires. A missing value list leaves the old lists in

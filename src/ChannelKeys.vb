@@ -670,7 +670,7 @@ Public Class ChannelKeys
         mnuCueList.MenuItems.Clear()
 
         aCues.Add("name")
-        hCues = RFU.TelnetFunctions.QueryPlayback(&H8000000, aCues, False)
+        hCues = RFU.TelnetFunctions.QueryPlayback(ALL_CUE_LISTS_HANDLE, aCues, False)
         If Not hCues Is Nothing Then
             ' Only the "name" field was requested, so the names come back under that key.
             aCues = hCues.Item("name")
@@ -697,7 +697,7 @@ Public Class ChannelKeys
         mnuSubPage.MenuItems.Clear()
 
         aCues.Add("name")
-        hCues = RFU.TelnetFunctions.QuerySubmasters(&H9000000, aCues, False)
+        hCues = RFU.TelnetFunctions.QuerySubmasters(ALL_LOOK_PAGES, aCues, False)
         If Not hCues Is Nothing Then
             aCues = hCues.Item("name")
             Dim iLoop As Integer

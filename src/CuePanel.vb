@@ -62,7 +62,7 @@ Public Class CuePanel
             colNames.Add("NextCueString")
 
 
-            dicCues = TelnetFunctions.QueryPlayback(&H8000000, colNames, False)
+            dicCues = TelnetFunctions.QueryPlayback(ALL_CUE_LISTS_HANDLE, colNames, False)
             If Not dicCues Is Nothing Then
 
                 If Not dicCues("Name") Is Nothing AndAlso Not dicCues("CurrentCueString") Is Nothing AndAlso Not dicCues("Handle") Is Nothing AndAlso Not dicCues("NextCueString") Is Nothing Then
@@ -201,7 +201,7 @@ Public Class CuePanel
                             ' Cue numbers arrive scaled by 1000, so 1500 shows as "1.5" and 2000
                             ' as "2". This text must match the first word of the current-cue
                             ' string for scroll lock to find the row.
-                            astrData(0) = CStr(colNumbers(iLoop) / 1000)
+                            astrData(0) = CStr(colNumbers(iLoop) / ITEM_NUMBER_SCALE)
                             astrData(1) = CStr(colNames(iLoop))
                             If iLoop < lsvCues.Items.Count Then
 

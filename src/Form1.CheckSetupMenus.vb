@@ -230,7 +230,7 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
             ' Hides the input panel once the address is accepted.
             SIP.Enabled = False
             ' URL and HOSTNAME change only after resolution succeeds.
-            URL = "http://" & tbxSetupIP.Text & ":443"
+            URL = "http://" & tbxSetupIP.Text & ":" & HORIZON_PORT_NUMBER
             HOSTNAME = tbxSetupIP.Text
             Return True
         Catch ex As Exception
@@ -301,7 +301,7 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
         'clear out the old list and add in our new stuff
         mnuCueList.MenuItems.Clear()
         qCriteria.Add("name")
-        reply = QueryPlayback(134217728, qCriteria, False) 'type 0x08000000 is cue lists
+        reply = QueryPlayback(ALL_CUE_LISTS_HANDLE, qCriteria, False) 'type 0x08000000 is cue lists
         If Not reply Is Nothing Then
             'get list of all cue list names
             qCriteria = CType(reply("name"), ArrayList)
@@ -330,7 +330,7 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
         mnuSubPage.MenuItems.Clear()
         qCriteria.Add("name")
         'get list of all submasters
-        reply = QuerySubmasters(&H9000000, qCriteria, False)
+        reply = QuerySubmasters(ALL_LOOK_PAGES, qCriteria, False)
         If Not reply Is Nothing Then
             'get list of all submaster names
             qCriteria = CType(reply("name"), ArrayList)

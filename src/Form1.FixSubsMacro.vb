@@ -685,7 +685,7 @@ Partial Public Class Form1
             infoReceive.Add("Predefined")
             infoReceive.Add("NumLooks")
 
-            HTSubData = QuerySubmasters(150994944, infoReceive, False)
+            HTSubData = QuerySubmasters(ALL_LOOK_PAGES, infoReceive, False)
 
             If HTSubData Is Nothing Then
             ElseIf (HTSubData.Item("Name") Is Nothing) Then
@@ -756,7 +756,7 @@ Partial Public Class Form1
                             ' Console submaster numbers carry the fader number in the thousands,
                             ' so integer division recovers it, e.g. 7012 \ 1000 = 7, which matches
                             ' the fourth fader when iSubStart is 3.
-                            If iSubStart + I + 1 = SubGroupNum.Item(J) \ 1000 Then
+                            If iSubStart + I + 1 = SubGroupNum.Item(J) \ ITEM_NUMBER_SCALE Then
                                 'store name for compare
                                 If SubTxtArray(I + 1).Text <> SubNames.Item(J) Then
                                     SubTxtArray(I + 1).Text = SubNames.Item(J)
@@ -852,7 +852,7 @@ Partial Public Class Form1
             strFkeyInfo = New String(2) {}
             infoReceive.Add("Name")
             infoReceive.Add("Handle")
-            htFkeysList = QueryVariable(218103807, infoReceive, False)
+            htFkeysList = QueryVariable(ALL_VARIABLE_PAGES_HANDLE, infoReceive, False)
 
             If htFkeysList Is Nothing Then
             ElseIf (htFkeysList.Item("Name") Is Nothing) Then

@@ -15,14 +15,13 @@ Partial Public Class Form1
     Dim bolTabChange As Boolean = True
     Dim strLevelFormat As String = "Value"
     ''' <summary>
-    ''' A hex literal with the top bit set fits an Integer only as a negative number. This one holds
-    ''' Integer.MinValue.
+    ''' CHANNEL_MASK has only the top bit set, so as an Integer it holds Integer.MinValue.
     ''' </summary>
-    Dim iMaskHandle As Integer = &H80000000
+    Dim iMaskHandle As Integer = CHANNEL_MASK
     ''' <summary>
     ''' Also negative as an Integer, because the top bit is set.
     ''' </summary>
-    Dim iTypeHandle As Integer = &H800FFFFE
+    Dim iTypeHandle As Integer = CHANNEL_RANGE
 
     ''' <summary>
     ''' The bound 6 is the upper index, not the count, so this holds seven slots, 0 to 6.

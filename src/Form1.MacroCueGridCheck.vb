@@ -31,14 +31,14 @@ Partial Public Class Form1
     Private Sub Fkey_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim tester As FKey = sender
         ' + binds tighter than Or in VB, so the page offset is added to the base first and the
-        ' press bit &H400000 is ORed onto the sum. For example, iFkeyStart 12 and key 3 add 14 to
-        ' the base. Mouse-up sends the same sum with &H800000 and a last argument of 0 instead of
-        ' 1.
-        TelnetFunctions.SendFkey(iFkeyStart + tester.Index - 1 + &H1412004F Or &H400000, tester.Index, cboFKpage.SelectedItem, 1)
+        ' press bit KeyMsgHandleKeyDown is ORed onto the sum. For example, iFkeyStart 12 and key 3
+        ' add 14 to the base. Mouse-up sends the same sum with KeyMsgHandleKeyUp and a last
+        ' argument of 0 instead of 1.
+        TelnetFunctions.SendFkey(iFkeyStart + tester.Index - 1 + KeyID_MacroKey01 Or KeyMsgHandleKeyDown, tester.Index, cboFKpage.SelectedItem, 1)
     End Sub
     Private Sub Fkey_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim tester As FKey = sender
-        TelnetFunctions.SendFkey(iFkeyStart + tester.Index - 1 + &H1412004F Or &H800000, tester.Index, cboFKpage.SelectedItem, 0)
+        TelnetFunctions.SendFkey(iFkeyStart + tester.Index - 1 + KeyID_MacroKey01 Or KeyMsgHandleKeyUp, tester.Index, cboFKpage.SelectedItem, 0)
     End Sub
 
     Private Sub cboFKpage_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboFKpage.SelectedIndexChanged
@@ -125,7 +125,7 @@ Partial Public Class Form1
             QCuelistName.Add("NextCueString")
             ' All four fields must come back. If any is missing, the playback list and
             ' CueListHandles are left as they were.
-            value = TelnetFunctions.QueryPlayback(&H8000000, QCuelistName, False)
+            value = TelnetFunctions.QueryPlayback(ALL_CUE_LISTS_HANDLE, QCuelistName, False)
             If Not value Is Nothing Then
                 If Not value("Name") Is Nothing Then
                     If Not value("CurrentCueString") Is Nothing Then
@@ -261,7 +261,7 @@ Partial Public Class Form1
                             ' Number is divided by 1000 and stored as text. For example, 12500
                             ' becomes "12.5". This text must match strPlaybackCue exactly for the
                             ' current-cue test below.
-                            ctxt(0) = QCueParams(j) / 1000
+                            ctxt(0) = QCueParams(j) / ITEM_NUMBER_SCALE
                             ctxt(1) = QCueText(j)
 
                             If j < lsvCues.Items.Count Then
@@ -482,7 +482,7 @@ Partial Public Class Form1
             Try
                 ' Each query covers 25 items, iLevelStart+1 to iLevelStart+25, matching the
                 ' 25-step paging buttons.
-                Qvalues = TelnetFunctions.QueryChannel(-2146435075, iLevelStart + 1 And &HFFFFFFFF, iLevelStart + 25 And &HFFFFFFFF, sData)
+                Qvalues = TelnetFunctions.QueryChannel(CHANNEL_RANGE_OFFSET, iLevelStart + 1 And &HFFFFFFFF, iLevelStart + 25 And &HFFFFFFFF, sData)
                 ' A Nothing result or any other failure is caught below. The grid keeps its
                 ' previous data, and it is not redrawn if the failure comes before Invalidate.
                 If Not Qvalues("State") Is Nothing Then
@@ -506,7 +506,7 @@ Partial Public Class Form1
                 ' Or binds looser than +, so each bound is iMaskHandle Or (iLevelStart + 1) and
                 ' iMaskHandle Or (iLevelStart + 25). For example, with start 25 the range is
                 ' &H1C00001A to &H1C000032.
-                Qvalues = TelnetFunctions.QueryOutput(&H1C0FFFFE, (iMaskHandle Or iLevelStart + 1) And &HFFFFFFFF, (iMaskHandle Or iLevelStart + 25) And &HFFFFFFFF, sData)
+                Qvalues = TelnetFunctions.QueryOutput(DMX_OUTPUT_RANGE, (iMaskHandle Or iLevelStart + 1) And &HFFFFFFFF, (iMaskHandle Or iLevelStart + 25) And &HFFFFFFFF, sData)
 
                 If Not Qvalues("Value") Is Nothing Then
                     mychangrid.ChanLevels = Qvalues("Value")
@@ -564,8 +564,8 @@ Partial Public Class Form1
     Private Sub bntGridDimmer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bntGridDimmer.Click
         mychangrid.TypeChannel = False
         ' iTypeHandle gets the same value that the dimmer query passes as its first argument.
-        iMaskHandle = &H1C000000
-        iTypeHandle = &H1C0FFFFE
+        iMaskHandle = OUTPUT_MASK
+        iTypeHandle = DMX_OUTPUT_RANGE
     End Sub
 
     Private Sub bntGridPercent_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

@@ -363,7 +363,7 @@ Public Class TelnetFunctions
 						If Not views(i) Is Nothing Then
 							num = Double.Parse(CStr(views.Item(i)))
 							views.RemoveAt(i)
-							num = num * 1000
+							num = num * ITEM_NUMBER_SCALE
 							views.Insert(i, num.ToString())
 						Else
 							views.RemoveAt(i)
@@ -557,7 +557,7 @@ Public Class TelnetFunctions
 			'parent  = submaster page
 			'child = submaster
 
-			If pb = &H9000000 Then
+			If pb = ALL_LOOK_PAGES Then
 				Index = "'*'"
 			Else
 				Index = pb.ToString()
@@ -580,7 +580,7 @@ Public Class TelnetFunctions
 						lst.RemoveAt(i)
 						' Look numbers are parsed as integers and scaled by 1000. "3" becomes
 						' "3000".
-						lst.Insert(i, (Int32.Parse(s) * 1000).ToString())
+						lst.Insert(i, (Int32.Parse(s) * ITEM_NUMBER_SCALE).ToString())
 					Next
 				End If
 			End If
