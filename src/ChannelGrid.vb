@@ -97,7 +97,7 @@ Public Class ChannelGrid
                      ByVal chanNum As String, ByVal chanLev As String, ByVal chanState As Integer, ByVal chanMLHandle As Integer)
         Dim BoxHeight As Integer
         Dim BoxWidth As Integer
-        Dim myE As Color = Color.Gray
+        Dim TextColor As Color = Color.Gray
         Dim FillerBrush As SolidBrush
         Dim DrawMode As Object = True
         ' The division gives a Double that is rounded when stored, so it can round up. Taking
@@ -109,7 +109,7 @@ Public Class ChannelGrid
         ' 20 rounds to 15, and 300 exceeds 297.9, so the height becomes 14.
         BoxHeight = (Me.Height - (Me.Height / 10)) / NumDown
         If BoxHeight * NumDown > (Me.Height - (Me.Height / 10)) Then BoxHeight -= 1
-        Dim myF As New Font("system", CSng(BoxHeight / 4), FontStyle.Bold)
+        Dim TextFont As New Font("system", CSng(BoxHeight / 4), FontStyle.Bold)
         Dim tSize As SizeF
         If ChannelMode Then
             Dim chanOffset As Integer
@@ -125,21 +125,21 @@ Public Class ChannelGrid
                 Case 0
                     Select Case chanState And &H3800
                         Case &H800
-                            myE = Color.Yellow
+                            TextColor = Color.Yellow
                         Case &H2000
-                            myE = Color.Yellow
+                            TextColor = Color.Yellow
                         Case &H1800
-                            myE = Color.Orange
+                            TextColor = Color.Orange
                         Case Else
                             Select Case chanState And &H70
                                 Case &H10
-                                    myE = Color.Cyan
+                                    TextColor = Color.Cyan
                                 Case &H20
-                                    myE = Color.Lime
+                                    TextColor = Color.Lime
                                 Case &H30
-                                    myE = Color.Magenta
+                                    TextColor = Color.Magenta
                                 Case &H40
-                                    myE = Color.White
+                                    TextColor = Color.White
                             End Select
                     End Select
                 Case 1
@@ -149,45 +149,45 @@ Public Class ChannelGrid
                     ' here, so it goes on to the &H70 check.
                     Select Case chanState And &H3800
                         Case &H800
-                            myE = Color.Yellow
+                            TextColor = Color.Yellow
                         Case &H2000
-                            myE = Color.Yellow
+                            TextColor = Color.Yellow
                         Case Else
                             Select Case chanState And &H70
                                 Case &H10
-                                    myE = Color.Cyan
+                                    TextColor = Color.Cyan
                                 Case &H20
-                                    myE = Color.Lime
+                                    TextColor = Color.Lime
                                 Case &H30
-                                    myE = Color.Magenta
+                                    TextColor = Color.Magenta
                                 Case &H40
-                                    myE = Color.White
+                                    TextColor = Color.White
                             End Select
                     End Select
                 Case 2
-                    myE = Color.Red
+                    TextColor = Color.Red
                 Case 3 'Fail
                     g.DrawRectangle(Pens.Red, iLeft, iTop, BoxWidth, BoxHeight)
                     g.FillRectangle(Brushes.Red, iLeft, CSng(iTop + (BoxHeight / 2)), BoxWidth, CSng(BoxHeight / 2))
-                    myE = Color.White
+                    TextColor = Color.White
             End Select
         Else
             ' In output mode the top half is filled blue and the level text keeps the default
             ' gray.
             g.FillRectangle(Brushes.Blue, iLeft, iTop, BoxWidth, CSng(BoxHeight / 2))
         End If
-        FillerBrush = New SolidBrush(myE)
-        tSize = g.MeasureString(chanNum, myF)
-        g.DrawString(chanNum.ToString, myF, Brushes.White, ((BoxWidth - tSize.Width) / 2) + iLeft, iTop + (BoxHeight / 8))
-        tSize = g.MeasureString(chanLev, myF)
+        FillerBrush = New SolidBrush(TextColor)
+        tSize = g.MeasureString(chanNum, TextFont)
+        g.DrawString(chanNum.ToString, TextFont, Brushes.White, ((BoxWidth - tSize.Width) / 2) + iLeft, iTop + (BoxHeight / 8))
+        tSize = g.MeasureString(chanLev, TextFont)
         ' A zero level whose state has low bits 0 and &H70 field &H30 is drawn blank instead
         ' of "0".
         If (chanLev = 0) AndAlso (chanState And &H73) = &H30 Then
-            g.DrawString(" ", myF, FillerBrush, ((BoxWidth - tSize.Width) / 2) + iLeft, iTop + (BoxHeight / 3) * 2)
+            g.DrawString(" ", TextFont, FillerBrush, ((BoxWidth - tSize.Width) / 2) + iLeft, iTop + (BoxHeight / 3) * 2)
         Else
-            g.DrawString(chanLev.ToString, myF, FillerBrush, ((BoxWidth - tSize.Width) / 2) + iLeft, iTop + (BoxHeight / 3) * 2)
+            g.DrawString(chanLev.ToString, TextFont, FillerBrush, ((BoxWidth - tSize.Width) / 2) + iLeft, iTop + (BoxHeight / 3) * 2)
         End If
-        myF.Dispose()
+        TextFont.Dispose()
         FillerBrush.Dispose()
     End Sub
 

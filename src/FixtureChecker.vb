@@ -36,7 +36,7 @@ Public Class FixtureChecker
 
         ' These labels are also the keys ButtonPress dispatches on, so renaming one changes what
         ' the key does.
-        Dim Btn_cnt As String() = {"7", "8", "9", "4", "5", "6", "1", "2", "3", "<", "0", "Clear"}
+        Dim BtnText As String() = {"7", "8", "9", "4", "5", "6", "1", "2", "3", "<", "0", "Clear"}
         For row As Integer = 0 To 3
             For incol = 0 To 2
                 ChkButtons(incol + (row * 3)) = New MyButton()
@@ -53,7 +53,7 @@ Public Class FixtureChecker
                 ' 25-high keys. Three 80-wide columns span 240.
                 ChkButtons(incol + (row * 3)).Top = 146 + (row * 26)
                 ChkButtons(incol + (row * 3)).Left = incol * 80
-                ChkButtons(incol + (row * 3)).Text = Btn_cnt(incol + (row * 3))
+                ChkButtons(incol + (row * 3)).Text = BtnText(incol + (row * 3))
 
                 ' Index is one-based, while the array slot is zero-based.
                 ChkButtons(incol + (row * 3)).Index = incol + 1 + (row * 3)
@@ -179,7 +179,7 @@ Public Class FixtureChecker
                     ' after the count has passed its limit advances on the next pass.
                     If AdvanceCnt >= AdvanceLimit(cboAdvTime.SelectedIndex) Then
                         AdvanceCnt = 0
-                        btnkNext_Click(Nothing, Nothing)
+                        btnChkNext_Click(Nothing, Nothing)
                     End If
                 End If
 
@@ -240,7 +240,7 @@ Public Class FixtureChecker
         End If
     End Sub
 
-    Private Sub btnkNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChkNext.Click
+    Private Sub btnChkNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChkNext.Click
 
         If Not IsNumeric(txtFixture.Text) Then
             txtFixture.Text = 1
@@ -371,7 +371,7 @@ Public Class FixtureChecker
         If Not IsNumeric(txtFlashFix.Text) Then
             txtFlashFix.Text = 1
         End If
-        ' Same numeric addition and active-list search as btnkNext_Click.
+        ' Same numeric addition and active-list search as btnChkNext_Click.
         txtFlashFix.Text += 1
 
         If Not ActiveFixtures Is Nothing Then
@@ -575,7 +575,7 @@ Public Class FixtureChecker
         Me.LowLabel.BackColor = Color.Black
         Me.LowLabel.ForeColor = Color.Orange
         '
-        'btnkNext
+        'btnChkNext
         '
         Me.btnChkNext.Location = New Point(112, 36)
         Me.btnChkNext.Name = "btnChkNext"
@@ -892,7 +892,7 @@ Public Class FixtureChecker
         btnFixON.Font = fntButtons
 
         '
-        'btnkNext
+        'btnChkNext
         '
         Me.btnChkNext.Location = New Point(margin + pnlShort.Width, margin + MenuSize)
         Me.btnChkNext.Size = pnlShort

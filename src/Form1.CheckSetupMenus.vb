@@ -10,7 +10,7 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
 
     'DECLARE CONTROLS MANUALLY
 
-    Private Sub btnkNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChkNext.Click
+    Private Sub btnChkNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChkNext.Click
         ' A blank or non-numeric box counts as 1, so the first Next from it lands on 2 or on the
         ' first active fixture above it.
         If Not IsNumeric(txtFixture.Text) Then txtFixture.Text = 1
@@ -280,7 +280,7 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
         SIP.Enabled = True
         lblSetupMessage.Text = ""
     End Sub
-    Private Sub tbxSetupIP_LostFocus1(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbxSetupIP.LostFocus
+    Private Sub tbxSetupIP_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbxSetupIP.LostFocus
         SIP.Enabled = False
     End Sub
 #End Region

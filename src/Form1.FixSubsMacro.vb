@@ -192,11 +192,11 @@ Partial Public Class Form1
 
     Private Sub ChanButtonPress(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 
-        Dim i As MyButton
+        Dim key As MyButton
         Dim nextOff As String
         Dim iActiveFix As Integer
 
-        i = CType(sender, MyButton)
+        key = CType(sender, MyButton)
 
         ' The active fixture list is fetched on the first key press if no tab change has loaded it
         ' yet.
@@ -207,7 +207,7 @@ Partial Public Class Form1
 
         ' Keys are dispatched on their caption, not their index. Renaming a btntext entry, or
         ' relabelling ChanButton1/2 to Look/Cue in record mode, changes which case a press runs.
-        Select Case i.Text
+        Select Case key.Text
 
             Case "Show"
                 'Shows the current selected Fader value.
@@ -501,7 +501,7 @@ Partial Public Class Form1
 
                 If bIsRecordMode > 1 Then
                     'add char to wait time.
-                    strCueToRecord = strCueToRecord & i.Text
+                    strCueToRecord = strCueToRecord & key.Text
                     If bIsRecordMode = 2 Then
                         txtChan.Text = "Record Look " & strCueToRecord
                     ElseIf bIsRecordMode = 3 Then
@@ -519,7 +519,7 @@ Partial Public Class Form1
                             bClearNext = False
                         End If
                         txt_pt.Focus()
-                        txt_pt.Text = txt_pt.Text & i.Text
+                        txt_pt.Text = txt_pt.Text & key.Text
 
                     End If
                 End If

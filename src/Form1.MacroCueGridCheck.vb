@@ -29,16 +29,16 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Fkey_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        Dim tester As FKey = sender
+        Dim key As FKey = sender
         ' + binds tighter than Or in VB, so the page offset is added to the base first and the
         ' press bit KeyMsgHandleKeyDown is ORed onto the sum. For example, iFkeyStart 12 and key 3
         ' add 14 to the base. Mouse-up sends the same sum with KeyMsgHandleKeyUp and a last
         ' argument of 0 instead of 1.
-        TelnetFunctions.SendFkey(iFkeyStart + tester.Index - 1 + KeyID_MacroKey01 Or KeyMsgHandleKeyDown, tester.Index, cboFKpage.SelectedItem, 1)
+        TelnetFunctions.SendFkey(iFkeyStart + key.Index - 1 + KeyID_MacroKey01 Or KeyMsgHandleKeyDown, key.Index, cboFKpage.SelectedItem, 1)
     End Sub
     Private Sub Fkey_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        Dim tester As FKey = sender
-        TelnetFunctions.SendFkey(iFkeyStart + tester.Index - 1 + KeyID_MacroKey01 Or KeyMsgHandleKeyUp, tester.Index, cboFKpage.SelectedItem, 0)
+        Dim key As FKey = sender
+        TelnetFunctions.SendFkey(iFkeyStart + key.Index - 1 + KeyID_MacroKey01 Or KeyMsgHandleKeyUp, key.Index, cboFKpage.SelectedItem, 0)
     End Sub
 
     Private Sub cboFKpage_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboFKpage.SelectedIndexChanged
@@ -465,7 +465,7 @@ Partial Public Class Form1
 
 
     End Sub
-    Private Sub DoGridTimer(ByVal iSlotas As Integer)
+    Private Sub DoGridTimer(ByVal iSlot As Integer)
         ' gets cue status and displays
 
         Dim Qvalues As Hashtable
@@ -585,7 +585,7 @@ Partial Public Class Form1
         ' this drives the main program
         timeRequest.Enabled = False
         Const CHAN As Integer = 0
-        Const FK As Integer = 1
+        Const GRID As Integer = 1
         Const CUE As Integer = 2
         Const SUB1 As Integer = 3
         Const FKEY As Integer = 4
@@ -599,28 +599,27 @@ Partial Public Class Form1
             iTimeSlot = 0
         End If
 
-        Dim C1 As TelnetConnection
-        C1 = TelnetConnection.GetInstance(HOSTNAME)
-        If C1.IsOpen Then
+        Dim conn As TelnetConnection
+        conn = TelnetConnection.GetInstance(HOSTNAME)
+        If conn.IsOpen Then
             MenuItem1.Text = "Connected To: " & HOSTNAME
         Else
             ' While TCPstate is 1, the title shows the last telnet message instead of the slot
             ' counter.
             If TCPstate = 1 Then
-                MenuItem1.Text = "Telnet:" & C1.lastMessage
+                MenuItem1.Text = "Telnet:" & conn.lastMessage
             Else
                 MenuItem1.Text = "Not Connected " & iTimeSlot.ToString & " " & HOSTNAME
             End If
         End If
 
 
-        ' Tab indexes must follow the constant order. Index 1 (FK) drives the channel grid, and
-        ' index 4 (FKEY) drives the function keys.
+        ' Tab indexes must follow the constant order.
         Select Case tabSelect.SelectedIndex
             Case CHAN
                 Call DoChanTimer(iTimeSlot)
 
-            Case FK
+            Case GRID
 
                 Call DoGridTimer(iTimeSlot)
 
@@ -649,21 +648,21 @@ Partial Public Class Form1
     Private Sub IntializeChKButtons()
         Dim i As Integer           '::: column
         Dim j As Integer           '::: row
-        Dim Text(11) As String
+        Dim btntext(11) As String
 
         ' Digits follow a phone keypad: 7-8-9 on top, then "<", 0 and "Clear" on the bottom row.
-        Text(0) = 7
-        Text(1) = 8
-        Text(2) = 9
-        Text(3) = 4
-        Text(4) = 5
-        Text(5) = 6
-        Text(6) = 1
-        Text(7) = 2
-        Text(8) = 3
-        Text(9) = "<"
-        Text(10) = 0
-        Text(11) = "Clear"
+        btntext(0) = 7
+        btntext(1) = 8
+        btntext(2) = 9
+        btntext(3) = 4
+        btntext(4) = 5
+        btntext(5) = 6
+        btntext(6) = 1
+        btntext(7) = 2
+        btntext(8) = 3
+        btntext(9) = "<"
+        btntext(10) = 0
+        btntext(11) = "Clear"
         For j = 0 To 3
             For i = 0 To 2
                 ' The grid is 4 rows of 3 buttons, each 80x25, with a 26 px row pitch starting at
@@ -676,7 +675,7 @@ Partial Public Class Form1
                 ChkButtons(i + (j * 3)).Font = New Font("System", 10, FontStyle.Bold)
                 ChkButtons(i + (j * 3)).Top = 146 + (j * 26)
                 ChkButtons(i + (j * 3)).Left = (i * 80)
-                ChkButtons(i + (j * 3)).Text = Text(i + (j * 3))
+                ChkButtons(i + (j * 3)).Text = btntext(i + (j * 3))
                 ChkButtons(i + (j * 3)).Index = (i + 1 + (j * 3))
 
                 TabPageCheck.Controls.Add(ChkButtons(i + (j * 3)))
@@ -687,11 +686,11 @@ Partial Public Class Form1
 
     End Sub
     Private Sub ButtonPress(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        Dim tester As MyButton = sender
+        Dim key As MyButton = sender
         Dim btnText As String
         Check_pt.Focus()
 
-        btnText = tester.Text
+        btnText = key.Text
 
         Select Case btnText
             Case "<"
@@ -708,7 +707,7 @@ Partial Public Class Form1
             Case Else
                 Check_pt.Focus()
 
-                Check_pt.Text = Check_pt.Text & tester.Text
+                Check_pt.Text = Check_pt.Text & key.Text
 
         End Select
         ' Any edit returns the edited box's button to its idle caption, so the next press starts a
@@ -792,7 +791,7 @@ Partial Public Class Form1
                         ' A shorter time chosen after the count has passed it advances at once.
                         If AdvanceCnt >= itemADvTime(cboAdvTime.SelectedIndex) Then
                             AdvanceCnt = 0
-                            btnkNext_Click(Nothing, Nothing)
+                            btnChkNext_Click(Nothing, Nothing)
                         End If
                     End If
                 End If

@@ -354,7 +354,7 @@ Public Class RFUPanel
     End Sub
 
     Private Sub InitSetupPanel()
-        Dim IPKeyString As String
+        Dim KeyString As String
 
         SetupPnl.Location = New Point(0, 0)
         SetupPnl.Parent = Me
@@ -362,28 +362,28 @@ Public Class RFUPanel
         SetupPnl.Visible = False
 
         'Get and set the IP address string
-        IPKeyString = GetRegValue(IP_REG_KEY)
-        If (IPKeyString IsNot Nothing) Then
+        KeyString = GetRegValue(IP_REG_KEY)
+        If (KeyString IsNot Nothing) Then
             ' A stored address replaces the global HOSTNAME before any connection is asked for.
             ' Without one, the built-in HOSTNAME is shown unchanged.
-            HOSTNAME = IPKeyString
-            SetupPnl.SetHostName(IPKeyString)
+            HOSTNAME = KeyString
+            SetupPnl.SetHostName(KeyString)
         Else
             SetupPnl.SetHostName(HOSTNAME)
         End If
         'Get and set the Grid Across String
-        IPKeyString = GetRegValue(GW_REG_KEY)
+        KeyString = GetRegValue(GW_REG_KEY)
         ' These reads mirror InitGridPanel, so the setup fields start with the same width and
         ' height as the grid.
-        If (IPKeyString IsNot Nothing) Then
-            SetupPnl.SetGridAcross(Int32.Parse(IPKeyString))
+        If (KeyString IsNot Nothing) Then
+            SetupPnl.SetGridAcross(Int32.Parse(KeyString))
         Else
             SetupPnl.SetGridAcross(5)
         End If
         'Get and set the Grid Down String
-        IPKeyString = GetRegValue(GH_REG_KEY)
-        If (IPKeyString IsNot Nothing) Then
-            SetupPnl.SetGridDown(Int32.Parse(IPKeyString))
+        KeyString = GetRegValue(GH_REG_KEY)
+        If (KeyString IsNot Nothing) Then
+            SetupPnl.SetGridDown(Int32.Parse(KeyString))
         Else
             SetupPnl.SetGridDown(5)
         End If

@@ -37,8 +37,8 @@ Public Class SetupPanel
 #Region "Setup Update"
     Private Sub DoSetupTimer(ByVal iSlot As Integer)
         Dim myString As String
-        Dim generic As Hashtable = TelnetFunctions.QuerySystem()
-        If Not generic Is Nothing Then myString = "Palette Engine Version: " + generic("EngineMajor") + "." + generic("EngineMinor") + "." + generic("EngineBuild") Else myString = "Palette Engine Version: unknown"
+        Dim sysInfo As Hashtable = TelnetFunctions.QuerySystem()
+        If Not sysInfo Is Nothing Then myString = "Palette Engine Version: " + sysInfo("EngineMajor") + "." + sysInfo("EngineMinor") + "." + sysInfo("EngineBuild") Else myString = "Palette Engine Version: unknown"
         InfoBox.Text = myString
 
         InfoBox2.Text = HOSTNAME + " " + TelnetFunctions.GetConnectionStatus()

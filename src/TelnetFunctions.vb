@@ -655,15 +655,15 @@ Public Class TelnetFunctions
 	''' tokens.
 	''' </summary>
 	Private Shared Function ParseListResult(ByVal res As String, ByVal cols As Integer) As ArrayList
-		Dim world As StringTok = New StringTok(res, CChar(vbTab))
+		Dim tokenizer As StringTok = New StringTok(res, CChar(vbTab))
 		Dim i As Integer = 0
 		Dim parseRes As ArrayList = New ArrayList()
 		While parseRes.Count <> cols
 			parseRes.Add(New ArrayList())
 		End While
-		While world.HasMoreTokens()
+		While tokenizer.HasMoreTokens()
 			Dim lst As ArrayList = CType(parseRes.Item(i), ArrayList)
-			Dim token As String = world.NextToken()
+			Dim token As String = tokenizer.NextToken()
 			' An empty field still takes its slot as Nothing, so the rows of every column stay
 			' aligned.
 			If token = "" Then
