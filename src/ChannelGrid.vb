@@ -178,14 +178,14 @@ Public Class ChannelGrid
         End If
         FillerBrush = New SolidBrush(TextColor)
         tSize = g.MeasureString(chanNum, TextFont)
-        g.DrawString(chanNum.ToString, TextFont, Brushes.White, ((BoxWidth - tSize.Width) / 2) + iLeft, iTop + (BoxHeight / 8))
+        g.DrawString(chanNum, TextFont, Brushes.White, ((BoxWidth - tSize.Width) / 2) + iLeft, iTop + (BoxHeight / 8))
         tSize = g.MeasureString(chanLev, TextFont)
         ' A zero level whose state has low bits 0 and &H70 field &H30 is drawn blank instead
         ' of "0".
         If (chanLev = 0) AndAlso (chanState And &H73) = &H30 Then
             g.DrawString(" ", TextFont, FillerBrush, ((BoxWidth - tSize.Width) / 2) + iLeft, iTop + (BoxHeight / 3) * 2)
         Else
-            g.DrawString(chanLev.ToString, TextFont, FillerBrush, ((BoxWidth - tSize.Width) / 2) + iLeft, iTop + (BoxHeight / 3) * 2)
+            g.DrawString(chanLev, TextFont, FillerBrush, ((BoxWidth - tSize.Width) / 2) + iLeft, iTop + (BoxHeight / 3) * 2)
         End If
         TextFont.Dispose()
         FillerBrush.Dispose()
@@ -276,7 +276,7 @@ Public Class ChannelGrid
             Try
                 ' Asks for one page, from LevelStart + 1 to LevelStart + width × height. For
                 ' example, LevelStart 200 on a 10 × 20 grid gives 201 to 400.
-                QueryStruct = TelnetFunctions.QueryChannel(CHANNEL_RANGE_OFFSET, ((LevelStart + 1) And &HFFFFFFFF), ((LevelStart + GridWidth * GridHeight)) And &HFFFFFFFF, chanParameters)
+                QueryStruct = TelnetFunctions.QueryChannel(CHANNEL_RANGE_OFFSET, LevelStart + 1, LevelStart + GridWidth * GridHeight, chanParameters)
                 If QueryStruct.Item("State") IsNot Nothing AndAlso _
                    QueryStruct.Item("MLHandle") IsNot Nothing AndAlso _
                    QueryStruct.Item("Handle") IsNot Nothing AndAlso _
@@ -309,7 +309,7 @@ Public Class ChannelGrid
             Dim QueryStruct As Hashtable
             Dim index As Integer
             Try
-                QueryStruct = TelnetFunctions.QueryOutput(DMX_OUTPUT_RANGE, ((MaskHandle Or (LevelStart + 1)) And &HFFFFFFFF), ((MaskHandle Or (LevelStart + GridWidth * GridHeight))) And &HFFFFFFFF, chanParameters)
+                QueryStruct = TelnetFunctions.QueryOutput(DMX_OUTPUT_RANGE, MaskHandle Or (LevelStart + 1), MaskHandle Or (LevelStart + GridWidth * GridHeight), chanParameters)
                 ' Only values are polled for outputs. States and handles are filled with zeros
                 ' and numbers are counted from LevelStart + 1, so all four lists stay the same
                 ' length, as OnPaint requires. A missing value list leaves the old lists in

@@ -284,7 +284,7 @@ Public Class CuePanel
     Private Sub CueGo(ByVal sender As Object, ByVal e As System.EventArgs)
 
         If lsvPlayBacks.SelectedIndices.Count <> 0 Then
-            TelnetFunctions.SendCueGo(CInt(CueListHandles(CInt(lsvPlayBacks.SelectedIndices(0)))), lsvPlayBacks.Items(CInt(lsvPlayBacks.SelectedIndices(0))).Text)
+            TelnetFunctions.SendCueGo(CInt(CueListHandles(lsvPlayBacks.SelectedIndices(0))), lsvPlayBacks.Items(lsvPlayBacks.SelectedIndices(0)).Text)
         End If
 
     End Sub
@@ -294,7 +294,7 @@ Public Class CuePanel
         ' cueHandles is indexed by cue row position, so it stays valid only while lsvCues rows
         ' match the last query. With no playback selected nothing is sent.
         If lsvCues.SelectedIndices.Count <> 0 AndAlso lsvPlayBacks.SelectedIndices.Count <> 0 Then
-            TelnetFunctions.SendCueGoTo(CInt(CueListHandles(CInt(lsvPlayBacks.SelectedIndices(0)))), CInt(cueHandles(CInt(lsvCues.SelectedIndices(0)))), False)
+            TelnetFunctions.SendCueGoTo(CInt(CueListHandles(lsvPlayBacks.SelectedIndices(0))), CInt(cueHandles(lsvCues.SelectedIndices(0))), False)
         End If
 
     End Sub
@@ -303,7 +303,7 @@ Public Class CuePanel
 
         If lsvCues.SelectedIndices.Count <> 0 AndAlso lsvPlayBacks.SelectedIndices.Count <> 0 Then
             ' The final argument is the only difference from the plain Goto button.
-            TelnetFunctions.SendCueGoTo(CInt(CueListHandles(CInt(lsvPlayBacks.SelectedIndices(0)))), CInt(cueHandles(CInt(lsvCues.SelectedIndices(0)))), True)
+            TelnetFunctions.SendCueGoTo(CInt(CueListHandles(lsvPlayBacks.SelectedIndices(0))), CInt(cueHandles(lsvCues.SelectedIndices(0))), True)
         End If
 
     End Sub
@@ -311,7 +311,7 @@ Public Class CuePanel
     Private Sub CueBack(ByVal sender As Object, ByVal e As System.EventArgs)
 
         If lsvPlayBacks.SelectedIndices.Count <> 0 Then
-            TelnetFunctions.SendCueHaltBack(CInt(CueListHandles(CInt(lsvPlayBacks.SelectedIndices(0)))), lsvPlayBacks.Items(CInt(lsvPlayBacks.SelectedIndices(0))).Text)
+            TelnetFunctions.SendCueHaltBack(CInt(CueListHandles(lsvPlayBacks.SelectedIndices(0))), lsvPlayBacks.Items(lsvPlayBacks.SelectedIndices(0)).Text)
         End If
 
     End Sub
@@ -319,7 +319,7 @@ Public Class CuePanel
     Private Sub CueRelease(ByVal sender As Object, ByVal e As System.EventArgs)
 
         If lsvPlayBacks.SelectedIndices.Count <> 0 Then
-            TelnetFunctions.SendCueRelease(CInt(CueListHandles(CInt(lsvPlayBacks.SelectedIndices(0)))))
+            TelnetFunctions.SendCueRelease(CInt(CueListHandles(lsvPlayBacks.SelectedIndices(0))))
         End If
 
     End Sub

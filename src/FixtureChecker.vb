@@ -73,7 +73,7 @@ Public Class FixtureChecker
         caller = sender
         Check_pt.Focus()
         ' Dispatch is by the key's Text.
-        Select Case CType(caller, MyButton).Text
+        Select Case caller.Text
             Case "<"
                 Check_pt.Focus()
                 If Check_pt.Text.Length > 0 Then
@@ -86,7 +86,7 @@ Public Class FixtureChecker
                 Check_pt.SelectAll()
             Case Else
                 Check_pt.Focus()
-                Check_pt.Text = Check_pt.Text & CType(caller, MyButton).Text
+                Check_pt.Text = Check_pt.Text & caller.Text
         End Select
 
         ' Resetting the active tab's toggle label means the next press starts a check or flash

@@ -171,7 +171,7 @@ Partial Public Class Form1
         ElseIf Not (iResult Is Nothing) Then
             If iResult.Count <> 0 Then
 
-                lblLevel.Text = nameForChannels.ToString & ": " & iDispChan.ToString & " = " & iResult.Item(0).ToString & "%"
+                lblLevel.Text = nameForChannels & ": " & iDispChan.ToString & " = " & iResult.Item(0).ToString & "%"
 
                 lblLevel.Visible = True
             Else

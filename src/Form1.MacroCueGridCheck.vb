@@ -482,7 +482,7 @@ Partial Public Class Form1
             Try
                 ' Each query covers 25 items, iLevelStart+1 to iLevelStart+25, matching the
                 ' 25-step paging buttons.
-                Qvalues = TelnetFunctions.QueryChannel(CHANNEL_RANGE_OFFSET, iLevelStart + 1 And &HFFFFFFFF, iLevelStart + 25 And &HFFFFFFFF, sData)
+                Qvalues = TelnetFunctions.QueryChannel(CHANNEL_RANGE_OFFSET, iLevelStart + 1, iLevelStart + 25, sData)
                 ' A Nothing result or any other failure is caught below. The grid keeps its
                 ' previous data, and it is not redrawn if the failure comes before Invalidate.
                 If Not Qvalues("State") Is Nothing Then
@@ -506,7 +506,7 @@ Partial Public Class Form1
                 ' Or binds looser than +, so each bound is iMaskHandle Or (iLevelStart + 1) and
                 ' iMaskHandle Or (iLevelStart + 25). For example, with start 25 the range is
                 ' &H1C00001A to &H1C000032.
-                Qvalues = TelnetFunctions.QueryOutput(DMX_OUTPUT_RANGE, (iMaskHandle Or iLevelStart + 1) And &HFFFFFFFF, (iMaskHandle Or iLevelStart + 25) And &HFFFFFFFF, sData)
+                Qvalues = TelnetFunctions.QueryOutput(DMX_OUTPUT_RANGE, iMaskHandle Or iLevelStart + 1, iMaskHandle Or iLevelStart + 25, sData)
 
                 If Not Qvalues("Value") Is Nothing Then
                     mychangrid.ChanLevels = Qvalues("Value")

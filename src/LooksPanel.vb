@@ -129,15 +129,15 @@ Public Class LooksPanel
             SubQueryResults = TelnetFunctions.QuerySubmasters(ALL_LOOK_PAGES, listStructure, False)
 
             If SubQueryResults IsNot Nothing Then
-                If SubQueryResults(CObj("Name")) IsNot Nothing Then
-                    If SubQueryResults(CObj("Handle")) IsNot Nothing Then
-                        If SubQueryResults(CObj("NumLooks")) IsNot Nothing Then
-                            If SubQueryResults(CObj("Predefined")) IsNot Nothing Then
+                If SubQueryResults("Name") IsNot Nothing Then
+                    If SubQueryResults("Handle") IsNot Nothing Then
+                        If SubQueryResults("NumLooks") IsNot Nothing Then
+                            If SubQueryResults("Predefined") IsNot Nothing Then
                                 bolTabChange = False
-                                listLookNames = CType(SubQueryResults(CObj("Name")), ArrayList)
-                                listLookPage = CType(SubQueryResults(CObj("Predefined")), ArrayList)
-                                listLookHandles = CType(SubQueryResults(CObj("Handle")), ArrayList)
-                                listNumLooks = CType(SubQueryResults(CObj("NumLooks")), ArrayList)
+                                listLookNames = CType(SubQueryResults("Name"), ArrayList)
+                                listLookPage = CType(SubQueryResults("Predefined"), ArrayList)
+                                listLookHandles = CType(SubQueryResults("Handle"), ArrayList)
+                                listNumLooks = CType(SubQueryResults("NumLooks"), ArrayList)
                                 Me.cboSubPage.Items.Clear()
                                 ' cboSubPage.Items and LookListHandles are kept parallel: the
                                 ' handle for combo entry i is LookListHandles(i). Both must be
@@ -175,18 +175,18 @@ Public Class LooksPanel
 
                 SubQueryResults = TelnetFunctions.QuerySubmasters(CType(LookListHandles(cboSubPage.SelectedIndex), Integer), listSubstructure, True)
                 If SubQueryResults IsNot Nothing AndAlso _
-                   SubQueryResults(CObj("Number")) IsNot Nothing AndAlso _
-                   SubQueryResults(CObj("Name")) IsNot Nothing AndAlso _
-                   SubQueryResults(CObj("Handle")) IsNot Nothing AndAlso _
-                   SubQueryResults(CObj("Value")) IsNot Nothing AndAlso _
-                   SubQueryResults(CObj("Type")) IsNot Nothing AndAlso _
-                   SubQueryResults(CObj("Index")) IsNot Nothing Then
-                    listSubNumbers = CType(SubQueryResults(CObj("Number")), ArrayList)
-                    listSubNames = CType(SubQueryResults(CObj("Name")), ArrayList)
-                    listSubHandles = CType(SubQueryResults(CObj("Handle")), ArrayList)
-                    listSubLevels = CType(SubQueryResults(CObj("Value")), ArrayList)
-                    listSubTypes = CType(SubQueryResults(CObj("Type")), ArrayList)
-                    listSubIndexes = CType(SubQueryResults(CObj("Index")), ArrayList)
+                   SubQueryResults("Number") IsNot Nothing AndAlso _
+                   SubQueryResults("Name") IsNot Nothing AndAlso _
+                   SubQueryResults("Handle") IsNot Nothing AndAlso _
+                   SubQueryResults("Value") IsNot Nothing AndAlso _
+                   SubQueryResults("Type") IsNot Nothing AndAlso _
+                   SubQueryResults("Index") IsNot Nothing Then
+                    listSubNumbers = CType(SubQueryResults("Number"), ArrayList)
+                    listSubNames = CType(SubQueryResults("Name"), ArrayList)
+                    listSubHandles = CType(SubQueryResults("Handle"), ArrayList)
+                    listSubLevels = CType(SubQueryResults("Value"), ArrayList)
+                    listSubTypes = CType(SubQueryResults("Type"), ArrayList)
+                    listSubIndexes = CType(SubQueryResults("Index"), ArrayList)
                     'thelooks array contains all the potentiometers for the selected Submaster page
                     For iCount = 0 To 5 ' need to input current data
                         boolFoundSub = False ' flag to indicate if we got valid response for item

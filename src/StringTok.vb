@@ -12,7 +12,7 @@ Public Class StringTok
         Private tokens() As String
 
         'Track the current token being processed
-        Private index As Integer = CType(0.0F, Integer)
+        Private index As Integer = 0
 
         'Constructor
         Public Sub New(ByVal strData As String, ByVal delimC As Char)

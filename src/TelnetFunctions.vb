@@ -592,7 +592,7 @@ Public Class TelnetFunctions
 		Dim txt As String
 		Dim conn As TelnetConnection
 
-		txt = "HC.VariableSet( " + "'"c + page + "'"c + ", " + index.ToString() + " , " + value.ToString() + ")"
+		txt = "HC.VariableSet( '" + page + "', " + index.ToString() + " , " + value.ToString() + ")"
 
 		conn = TelnetConnection.GetInstance(HOSTNAME)
 		If conn.IsOpen Then

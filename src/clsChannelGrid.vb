@@ -146,7 +146,7 @@ Public Class clsChannelGrid
         ' colText stays gray when no case sets it, as in download mode.
         bruText = New SolidBrush(colText)
         WordSize = g.MeasureString(chanNum, regfont)
-        g.DrawString(chanNum.ToString, regfont, Brushes.White, (BLOCK_WIDTH - WordSize.Width) / 2 + iLeft, iTop + 5)
+        g.DrawString(chanNum, regfont, Brushes.White, (BLOCK_WIDTH - WordSize.Width) / 2 + iLeft, iTop + 5)
         WordSize = g.MeasureString(chanLev, regfont)
 
         'DoOne, for Gotolevel, implement blanking the USB/LSB/AM/FM
@@ -155,7 +155,7 @@ Public Class clsChannelGrid
             ' mute and mode bits, so only mode &H30 with both low bits clear matches.
             g.DrawString(" ", regfont, bruText, (BLOCK_WIDTH - WordSize.Width) / 2 + iLeft, iTop + 24)
         Else
-            g.DrawString(chanLev.ToString, regfont, bruText, (BLOCK_WIDTH - WordSize.Width) / 2 + iLeft, iTop + 24)
+            g.DrawString(chanLev, regfont, bruText, (BLOCK_WIDTH - WordSize.Width) / 2 + iLeft, iTop + 24)
         End If
 
         regfont.Dispose()
