@@ -99,7 +99,6 @@ Public Class ChannelGrid
         Dim BoxWidth As Integer
         Dim TextColor As Color = Color.Gray
         Dim FillerBrush As SolidBrush
-        Dim DrawMode As Object = True
         ' The division gives a Double that is rounded when stored, so it can round up. Taking
         ' one off keeps the whole row inside the control: with a width of 198 and 10 across,
         ' 19.8 rounds to 20, 200 exceeds 198, and the width becomes 19.

@@ -237,16 +237,13 @@ Public Class ChannelKeys
         Dim but As MyButton
         but = CType(sender, MyButton)
 
-        Dim strText As String
-        strText = but.Text
-
         ' Fixtures are fetched lazily on the first key press outside output mode. A failed fetch
         ' leaves the list Nothing, and the next press retries.
         If (ActiveFixtures Is Nothing) Then
             If Not boolIsOutputMode Then GetActiveFixtures()
         End If
 
-        Select Case strText
+        Select Case but.Text
             Case "Show"
                 DisplayCurrent()
             Case "Snext"

@@ -16,7 +16,6 @@ Public Class CuePanel
     Private bolScrollLock As Boolean
 
     Private bntCueGo As New MyButton
-    Private bneCueRelease As New MyButton
     Private bntCueGotoH As New MyButton
     Private bntCueGotoR As New MyButton
     Private bntCueRelease As New MyButton

@@ -29,12 +29,7 @@ Partial Public Class Form1
         TCPstate = 0
 
         'Set version and warning.
-        Dim Assmbly As System.Reflection.Assembly
-        Assmbly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim assmblyName As System.Reflection.AssemblyName = Assmbly.GetName()
-        Dim vVersion As System.Version
-
-        vVersion = assmblyName.Version
+        Dim vVersion As System.Version = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version
 
         ' lblWarning - reserve a space for a big warning that appears if something really serious happens to the system?
         LblWarning.Text = "Warning" & vbNewLine & "Connection to Palette has been lost.  Make sure Palette is running, IP address is correct and connections are secure." & vbNewLine
@@ -660,7 +655,6 @@ Partial Public Class Form1
         Dim infoReceive As System.Collections.ArrayList
         Dim lngLookListHandles As ArrayList
         Dim strPredefined As ArrayList
-        Dim strTemp() As String
         Dim J As Integer
         Dim imatch As Boolean
 
@@ -679,7 +673,6 @@ Partial Public Class Form1
             'SUBMASTERS
             bolTabChange = False
             infoReceive = New ArrayList
-            strTemp = New String(2) {}
             infoReceive.Add("Name")
             infoReceive.Add("Handle")
             infoReceive.Add("Predefined")
@@ -722,7 +715,6 @@ Partial Public Class Form1
             ' Populate Submaster array with current list of submasters
 
             infoRequest = New ArrayList
-            infoReceive = New ArrayList
             infoRequest.Add("Name")
             infoRequest.Add("Number")
             infoRequest.Add("Handle")
@@ -843,13 +835,10 @@ Partial Public Class Form1
         Dim infoReceive As ArrayList
         Dim htFkeysList As HashTable
         Dim htFkeyData As Hashtable
-        Dim Fkeys As ArrayList
-        Dim strFkeyInfo() As String
 
         ' Changes to to a new project, new cbo
         If bolTabChange Then
             infoReceive = New ArrayList
-            strFkeyInfo = New String(2) {}
             infoReceive.Add("Name")
             infoReceive.Add("Handle")
             htFkeysList = QueryVariable(ALL_VARIABLE_PAGES_HANDLE, infoReceive, False)
@@ -870,7 +859,6 @@ Partial Public Class Form1
         ElseIf cboFKpage.SelectedIndex <> -1 Then
 
             infoRequest = New ArrayList
-            Fkeys = New ArrayList
             infoRequest.Add("Name")
             infoRequest.Add("VariableType")
             infoRequest.Add("CurrentValue")

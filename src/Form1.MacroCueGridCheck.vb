@@ -687,12 +687,9 @@ Partial Public Class Form1
     End Sub
     Private Sub ButtonPress(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim key As MyButton = sender
-        Dim btnText As String
         Check_pt.Focus()
 
-        btnText = key.Text
-
-        Select Case btnText
+        Select Case key.Text
             Case "<"
                 Check_pt.Focus()
                 If Check_pt.Text.Length > 0 Then

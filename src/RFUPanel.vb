@@ -28,8 +28,7 @@ Public Class RFUPanel
 
     End Sub
     Public Function ConnectionStatus() As String
-        Dim inst As TelnetConnection = TelnetConnection.GetInstance(modGlobals.HOSTNAME)
-        Return inst.lastMessage
+        Return TelnetConnection.GetInstance(modGlobals.HOSTNAME).lastMessage
     End Function
 
     Public Sub DisableIPEditing()
@@ -48,9 +47,9 @@ Public Class RFUPanel
             SetRegValue(IP_REG_KEY, modGlobals.HOSTNAME)
 
             ' The old connection is closed before one is requested for the new host. HOSTNAME must
-            ' already hold the new value at this point. The returned instance is not kept here.
+            ' already hold the new value at this point.
             TelnetConnection.CloseInstance()
-            Dim inst As TelnetConnection = TelnetConnection.GetInstance(modGlobals.HOSTNAME)
+            TelnetConnection.GetInstance(modGlobals.HOSTNAME)
         End Set
     End Property
     Public Property ChannelGridNumDown() As Integer

@@ -42,7 +42,6 @@ Public Class SetupPanel
         InfoBox.Text = myString
 
         InfoBox2.Text = HOSTNAME + " " + TelnetFunctions.GetConnectionStatus()
-        iSlot = 0
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick

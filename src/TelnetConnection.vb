@@ -112,12 +112,10 @@ Public Class TelnetConnection
         ' Socket may be busy/obstructed -> wait
         ' Connection might be being restored -> wait/ignore
         If IsOpen() Then
-            Dim fdbs As String
             If EchoToConsole Then
                 Console.WriteLine("OUT:" + s)
             End If
-            fdbs = s + vbCrLf
-            Dim sendBytes As [Byte]() = Encoding.ASCII.GetBytes(fdbs)
+            Dim sendBytes As [Byte]() = Encoding.ASCII.GetBytes(s + vbCrLf)
             If ns Is Nothing Then
                 busy = False
                 Exit Sub
@@ -151,16 +149,13 @@ Public Class TelnetConnection
         ' Socket may be busy/obstructed -> wait
         ' Connection might be being restored -> wait/ignore
         If Not IsOpen() Then busy = False : Return Nothing
-        Dim data As String
         Dim bytes As Byte()
         Dim numBytesRead As Integer
         Dim sb As System.Text.StringBuilder
-        Dim Sleeps As Integer = 0
         If ns Is Nothing Then busy = False : Return Nothing
         ' VB array bounds are inclusive, so this buffer holds 4097 bytes.
         bytes = New Byte(4096) {}
         sb = New System.Text.StringBuilder(32768)
-        data = New String(Chr(0), 10240)
         numBytesRead = 0
         Try
             ' wait for data
@@ -168,7 +163,6 @@ Public Class TelnetConnection
                 ' Waits for data, an unreadable stream, or Abort from Cleanup, so with no reply it
                 ' returns only after the supervision timer drops the link.
                 Threading.Thread.Sleep(0)
-                Sleeps += 1
             End While
             If Not ns.CanRead Or Abort Then
                 busy = False

@@ -93,8 +93,6 @@ Public Class TelnetFunctions
 	End Sub
 
 	Friend Shared Sub SendOutputCapture(ByVal Output As String, ByVal level As String)
-		Dim fixTab As New Hashtable()
-		Dim fixList As ArrayList = New ArrayList()
 		Dim conn As TelnetConnection = TelnetConnection.GetInstance(HOSTNAME)
 		Dim cmd
 
@@ -109,8 +107,6 @@ Public Class TelnetFunctions
 	End Sub
 
 	Friend Shared Sub SendOutputRelease(ByVal Output As String)
-		Dim fixTab As New Hashtable()
-		Dim fixList As ArrayList = New ArrayList()
 		Dim conn As TelnetConnection = TelnetConnection.GetInstance(HOSTNAME)
 		Dim cmd
 
@@ -125,8 +121,6 @@ Public Class TelnetFunctions
 	End Sub
 
 	Friend Shared Sub SendCueRecord(ByVal CueList As String, ByVal cue As String)
-		Dim fixTab As New Hashtable()
-		Dim fixList As ArrayList = New ArrayList()
 		Dim conn As TelnetConnection = TelnetConnection.GetInstance(HOSTNAME)
 		Dim cmd
 
@@ -141,8 +135,6 @@ Public Class TelnetFunctions
 	End Sub
 
 	Friend Shared Sub SendLookRecord(ByVal LookPage As String, ByVal Look As String)
-		Dim fixTab As New Hashtable()
-		Dim fixList As ArrayList = New ArrayList()
 		Dim conn As TelnetConnection = TelnetConnection.GetInstance(HOSTNAME)
 		Dim cmd
 
@@ -334,8 +326,6 @@ Public Class TelnetFunctions
 			End If
 		Next
 
-		res = New Hashtable()
-
 		'get info
 		If Parent Then
 			res = TelnetGet(CAT_CUE, pb.ToString(), "'*'", views)
@@ -405,9 +395,6 @@ Public Class TelnetFunctions
 			txt = (txt + ("," + i.ToString()))
 		End While
 
-		r = New Hashtable()
-		r.Clear()
-
 		r = TelnetGet(CAT_FIXTURE, Nothing, "'" + txt + "'", props)
 		If Not r Is Nothing Then
 			' The "Value" key is always added, and it holds Nothing when intensity was not in
@@ -444,8 +431,6 @@ Public Class TelnetFunctions
 			txt = (txt + ("," + i.ToString()))
 		End While
 
-		res = New Hashtable()
-
 		res = TelnetGet(CAT_OUTPUT, Nothing, "'" + txt + "'", props)
 
 		If res IsNot Nothing Then
@@ -471,7 +456,7 @@ Public Class TelnetFunctions
 	Friend Shared Function QuerySystem() As Hashtable
 		Dim props As ArrayList = New ArrayList()
 
-		Dim res As Hashtable = New Hashtable()
+		Dim res As Hashtable
 
 		props.Add(PROP_VERSION)
 
@@ -550,7 +535,7 @@ Public Class TelnetFunctions
 	End Sub
 
 	Friend Shared Function QuerySubmasters(ByVal pb As Integer, ByVal props As ArrayList, ByVal Parent As Boolean) As Hashtable
-		Dim res As Hashtable = New Hashtable()
+		Dim res As Hashtable
 		If Not Parent Then
 			Dim Index As String
 
@@ -631,8 +616,6 @@ Public Class TelnetFunctions
 			res = TelnetGet(CAT_VARPAGE, Nothing, "'*'", views)
 		End If
 
-		i = 0
-
 		'get info
 		If Not res Is Nothing Then
 
@@ -688,7 +671,6 @@ Public Class TelnetFunctions
 		' and reads back one reply of tab separated values between "<category>>" and "<".
 
 		Dim res As Hashtable = New Hashtable
-		res.Clear()
 		Dim conn As TelnetConnection = TelnetConnection.GetInstance(HOSTNAME)
 		If conn.IsOpen = True Then
 			Dim cmds As StringBuilder = New StringBuilder

@@ -81,7 +81,7 @@ Public Class clsChannelGrid
             'chanState contains the state info and the assigned
             '        interactive handle.
 
-            Dim bytHandle, bytState, bytSSB, bytMode As Integer
+            Dim bytHandle, bytState As Integer
             bytState = chanState And &HF
             bytHandle = 0
             If chanMLHandle <> 0 Then
@@ -167,7 +167,6 @@ Public Class clsChannelGrid
         Dim iTop As Integer
         Dim iLeft As Integer
         Dim chanNum As String
-        Dim chnStr As String
         Dim newg As Graphics
         Dim img As Bitmap
         ' Drawing goes to an offscreen bitmap and is copied in one step, and the black fill stands
@@ -184,8 +183,7 @@ Public Class clsChannelGrid
             ' A tile with any Nothing entry is left blank but still takes its place in the grid.
             If intChanLevels.Item(c) IsNot Nothing AndAlso intChanNumbers.Item(c) IsNot Nothing AndAlso intChanStates.Item(c) IsNot Nothing AndAlso intChanMLHandle.Item(c) IsNot Nothing Then
                 ' Only the low 12 bits of the channel number are shown, so &H1005 displays as 5.
-                chnStr = CStr(intChanNumbers.Item(c) And &HFFF)
-                chanNum = chnStr
+                chanNum = CStr(intChanNumbers.Item(c) And &HFFF)
                 DoOne(newg, iLeft, iTop, chanNum, intChanLevels.Item(c), intChanStates.Item(c), intChanMLHandle.Item(c))
             End If
             iLeft = iLeft + BLOCK_WIDTH
