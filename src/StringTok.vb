@@ -33,7 +33,7 @@ Public Class StringTok
         'Tokenize function
         Public Sub Tokenize()
             ' Empty parts are kept: "a,,b" split on ',' gives three tokens, the middle one empty.
-            tokens = str.Split(New [Char]() {delim})
+            tokens = str.Split(New Char() {delim})
         End Sub
 
         'TokenCount function

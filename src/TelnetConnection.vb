@@ -115,7 +115,7 @@ Public Class TelnetConnection
             If EchoToConsole Then
                 Console.WriteLine("OUT:" + s)
             End If
-            Dim sendBytes As [Byte]() = Encoding.ASCII.GetBytes(s + vbCrLf)
+            Dim sendBytes As Byte() = Encoding.ASCII.GetBytes(s + vbCrLf)
             If ns Is Nothing Then
                 busy = False
                 Exit Sub
@@ -216,7 +216,7 @@ Public Class TelnetConnection
             lastMessage = "Preparing"
             ' Setup connection (suppress verbose)
             Dim str As String = "noprompt" & vbCrLf & "noecho"
-            Dim cbytes As [Byte]() = Encoding.ASCII.GetBytes(str + vbCrLf)
+            Dim cbytes As Byte() = Encoding.ASCII.GetBytes(str + vbCrLf)
             If ns.CanWrite Then
                 ns.Write(cbytes, 0, cbytes.Length)
                 ns.Flush()

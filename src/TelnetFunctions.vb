@@ -391,8 +391,8 @@ Public Class TelnetFunctions
 		End If
 		txt = i.ToString()
 		While i <> rangeEnd
-			i = (i + step_val)
-			txt = (txt + ("," + i.ToString()))
+			i = i + step_val
+			txt = txt + "," + i.ToString()
 		End While
 
 		r = TelnetGet(CAT_FIXTURE, Nothing, "'" + txt + "'", props)
@@ -427,8 +427,8 @@ Public Class TelnetFunctions
 		End If
 		txt = i.ToString()
 		While i <> rangeEnd
-			i = (i + step_val)
-			txt = (txt + ("," + i.ToString()))
+			i = i + step_val
+			txt = txt + "," + i.ToString()
 		End While
 
 		res = TelnetGet(CAT_OUTPUT, Nothing, "'" + txt + "'", props)
