@@ -1,6 +1,6 @@
 Imports Microsoft.Win32
 
-''' <summary>Jobs 1 to 11: the program's main window against the console stand-in.</summary>
+''' <summary>The program's main window against the console stand-in.</summary>
 Public Class Form1Tests
     Inherits Harness
 
@@ -21,7 +21,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job01_FirstStartOpensOnSet_StoredAddressConnects()
+    Public Sub FirstStartOpensOnSet_StoredAddressConnects()
         Dim f As New Form1()
         f.Show()
         Assert.Equal("Set", f.tabSelect.SelectedTab.Text)
@@ -34,7 +34,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job02_ConnectValidatesStoresAndMovesToTheNewConsole()
+    Public Sub ConnectValidatesStoresAndMovesToTheNewConsole()
         Dim second As Server = StartConsole("127.0.0.2")
         Try
             second.Show.EngineVersion = "4.5.6"
@@ -62,7 +62,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job03_FixKeysSelectAndSetLevels_NextSkipsUnpatched()
+    Public Sub FixKeysSelectAndSetLevels_NextSkipsUnpatched()
         Dim f As Form1 = Open()
         Tick(f, f.tabPageChan)
         Keys(f.panChan, "1", "+", "3", "Thru", "5", "-", "4", "@", "5", "5", "Enter")
@@ -99,7 +99,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job04_ShowAndSnextWatchAFixtureLevel()
+    Public Sub ShowAndSnextWatchAFixtureLevel()
         Fixture(3)("intensity") = "40"
         Dim f As Form1 = Open()
         Tick(f, f.tabPageChan)
@@ -112,7 +112,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job05_RecordCueAndLook_BackspaceStepsOut()
+    Public Sub RecordCueAndLook_BackspaceStepsOut()
         Dim f As Form1 = Open()
         Tick(f, f.tabPageChan)
         Keys(f.panChan, "Rec", "<")
@@ -143,7 +143,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job06_GridShowsFixturesAndOutputs_Paged()
+    Public Sub GridShowsFixturesAndOutputs_Paged()
         Fixture(1)("intensity") = "30"
         Dim f As Form1 = Open()
         Dim grid As clsChannelGrid = CType(Field(f, "mychangrid"), clsChannelGrid)
@@ -164,7 +164,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job07_CueTabListsPlaybacksAndCues_ButtonsMoveTheList()
+    Public Sub CueTabListsPlaybacksAndCues_ButtonsMoveTheList()
         Dim f As Form1 = Open()
         Dim main As ShowItem = Console.Show.CueLists(0)
         SetField(f, "iTimeSlot", 0)
@@ -205,7 +205,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job08_SubsFadersShowAndFadeLooks()
+    Public Sub SubsFadersShowAndFadeLooks()
         Dim f As Form1 = Open()
         Tick(f, f.tabPageSub)
         Assert.Equal(1, f.cboSubPage.Items.Count)
@@ -231,7 +231,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job09_MacroKeysShowAndSetVariables()
+    Public Sub MacroKeysShowAndSetVariables()
         Console.Show.VariablePages(0).Children(1)("value") = "1"
         Dim f As Form1 = Open()
         Tick(f, f.tabPageFkey, 2)
@@ -254,7 +254,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job10_CheckAndFlash_LeavingTheTabEndsFlashes()
+    Public Sub CheckAndFlash_LeavingTheTabEndsFlashes()
         Dim f As Form1 = Open()
         Tick(f, f.TabPageCheck)
         Press(f.btnFixON)
@@ -306,7 +306,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job11_ClosingTheWindowClosesTheConnection()
+    Public Sub ClosingTheWindowClosesTheConnection()
         Dim f As Form1 = Open()
         f.Close()
         Assert.Null(GetType(TelnetConnection).GetField("cn", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing))

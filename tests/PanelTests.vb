@@ -1,6 +1,6 @@
 Imports Microsoft.Win32
 
-''' <summary>Jobs 12 to 20: RFUPanel taken from an RFUControl and placed in a host form.</summary>
+''' <summary>RFUPanel taken from an RFUControl and placed in a host form.</summary>
 Public Class PanelTests
     Inherits Harness
 
@@ -33,7 +33,7 @@ Public Class PanelTests
     End Function
 
     <Fact>
-    Public Sub Job12_PanelLoadsAddressAndGridFromRegistryAndOpensOnSetup()
+    Public Sub PanelLoadsAddressAndGridFromRegistryAndOpensOnSetup()
         Store("IPaddress", "127.0.0.2", "GridWidth", "4", "GridHeight", "3")
         Dim panel As RFUPanel = Place()
         Assert.Equal("127.0.0.2", panel.ConsoleUrl)
@@ -43,7 +43,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub Job13_ViewButtonsSwitchViews()
+    Public Sub ViewButtonsSwitchViews()
         Dim panel As RFUPanel = Place()
         Dim views As New Dictionary(Of MyButton, String) From {
             {panel.ChanButton, "ChKeys"}, {panel.GridButton, "ChGrid"}, {panel.CueButton, "CuesPanel"},
@@ -57,7 +57,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub Job14_KeypadSetsLevelsCapturesOutputsAndRecords()
+    Public Sub KeypadSetsLevelsCapturesOutputsAndRecords()
         Dim pad As ChannelKeys = OpenView(Of ChannelKeys)("ChanButton", "ChKeys")
         Keys(pad, "2", "@", "6", "Enter")
         WaitReceived("HC.SetLevel('','60%')")
@@ -88,7 +88,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub Job15_GridShowsAPageOfFixturesOrOutputs()
+    Public Sub GridShowsAPageOfFixturesOrOutputs()
         Store("GridWidth", "4", "GridHeight", "2")
         Dim grid As ChannelGrid = OpenView(Of ChannelGrid)("GridButton", "ChGrid")
         Fixture(1)("intensity") = "45"
@@ -119,7 +119,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub Job16_CuesViewListsAndGoes_LockIconToggles()
+    Public Sub CuesViewListsAndGoes_LockIconToggles()
         Dim cues As CuePanel = OpenView(Of CuePanel)("CueButton", "CuesPanel")
         CallOn(cues, "DoCueTimer", 0)
         CallOn(cues, "DoCueTimer", 1)
@@ -146,7 +146,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub Job17_LooksViewShowsNamesAndFades()
+    Public Sub LooksViewShowsNamesAndFades()
         Dim looks As LooksPanel = OpenView(Of LooksPanel)("LooksButton", "LooksPnl")
         CallOn(looks, "DoSubTimer", 0)
         CallOn(looks, "DoSubTimer", 1)
@@ -168,7 +168,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub Job18_CheckViewChecksAndFlashes()
+    Public Sub CheckViewChecksAndFlashes()
         Dim check As FixtureChecker = OpenView(Of FixtureChecker)("CheckButton", "FixtureCheck")
         CallOn(check, "DoCheckTimer", 0)
         Keys(check, "Clear", "2")
@@ -211,7 +211,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub Job19_SetupShowsStatusAndAppliesAddressAndGrid()
+    Public Sub SetupShowsStatusAndAppliesAddressAndGrid()
         Dim panel As RFUPanel = Place()
         Dim setup As SetupPanel = View(Of SetupPanel)(panel, "SetupPnl")
         WaitOpen()
@@ -230,7 +230,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub Job20_HostCallsDoWhatTheySay()
+    Public Sub HostCallsDoWhatTheySay()
         Dim panel As RFUPanel = Place()
         panel.ConsoleUrl = "localhost"
         Assert.Equal("localhost", HOSTNAME)

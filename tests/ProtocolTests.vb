@@ -3,7 +3,7 @@ Imports System.Net.Sockets
 Imports System.Text
 Imports System.Threading
 
-''' <summary>The rules of TelnetFunctions that the jobs rest on.</summary>
+''' <summary>The rules of TelnetFunctions that the main window and the panel rest on.</summary>
 Public Class ProtocolTests
     Inherits Harness
 
