@@ -576,7 +576,7 @@ Public Class ChannelKeys
 
     Private Sub ResizeButtons()
         Dim fixBut As New System.Drawing.Size
-        Dim many As New System.Drawing.Size
+        Dim boxSize As New System.Drawing.Size
         Dim RowLoop As Integer
         Dim ColLoop As Integer, a As Integer
         Dim butLoc As New System.Drawing.Point
@@ -614,13 +614,13 @@ Public Class ChannelKeys
 
         ' Both boxes are half the width minus 20. The level box is right-aligned, leaving a gap
         ' between them.
-        many = New System.Drawing.Size((Width / 2) - 20, 20)
+        boxSize = New System.Drawing.Size((Width / 2) - 20, 20)
         txtChan.Top = 10
         txtChan.Left = 0
-        txtChan.Size = many
+        txtChan.Size = boxSize
         txtChanLev.Top = 10
-        txtChanLev.Left = Me.Width - many.Width
-        txtChanLev.Size = many
+        txtChanLev.Left = Me.Width - boxSize.Width
+        txtChanLev.Size = boxSize
         lblLevel.Top = 30
         lblLevel.Left = 0
         lblLevel.Width = Me.Width

@@ -104,7 +104,7 @@ Partial Public Class Form1
         Dim iValueIndex As Integer
         Dim itemCue As ListViewItem
         Dim QCueText As ArrayList
-        Dim QValue As ArrayList
+        Dim QCueFlags As ArrayList
         Dim QCueParams As ArrayList
         Dim Qcues As Hashtable
         Dim j As Integer
@@ -241,7 +241,7 @@ Partial Public Class Form1
             If lsvPlaybacks.SelectedIndices.Count > 0 Then
                 QCueParams = New ArrayList()
                 QCueText = New ArrayList()
-                QValue = New ArrayList()
+                QCueFlags = New ArrayList()
 
                 ctxt = New String(1) {}
                 QCueParams.Add("Name")
@@ -255,7 +255,7 @@ Partial Public Class Form1
                     QCueParams = Qcues("Number")
                     QCueText = Qcues("Name")
                     cueHandles = Qcues("Handle")
-                    QValue = Qcues("Flags")
+                    QCueFlags = Qcues("Flags")
                     If Not QCueParams Is Nothing Then
                         For j = 0 To QCueParams.Count - 1
                             ' Number is divided by 1000 and stored as text. For example, 12500
@@ -301,7 +301,7 @@ Partial Public Class Form1
                             ' The mask keeps the low four bits and bit 7. Any value not listed
                             ' leaves the row with the colors it already had, which, for a reused
                             ' row, are from an earlier cue.
-                            Select Case QValue(j) And &H8F
+                            Select Case QCueFlags(j) And &H8F
                                 Case 0
                                     itemCue.BackColor = Color.Black
                                     itemCue.ForeColor = Color.White
@@ -587,7 +587,7 @@ Partial Public Class Form1
         Const CHAN As Integer = 0
         Const GRID As Integer = 1
         Const CUE As Integer = 2
-        Const SUB1 As Integer = 3
+        Const SUBS As Integer = 3
         Const FKEY As Integer = 4
         Const CHECK As Integer = 5
         Const Setup As Integer = 6
@@ -627,7 +627,7 @@ Partial Public Class Form1
 
                 Call DoCueTimer(iTimeSlot)
 
-            Case SUB1
+            Case SUBS
 
                 Call DoSubTimer(iTimeSlot)
 

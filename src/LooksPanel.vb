@@ -116,7 +116,7 @@ Public Class LooksPanel
         If bolTabChange = True Then
             Dim listStructure As New ArrayList
             Dim arrLookList(2) As String
-            Dim listLookNames, listLookPage, listLookHandles, listNumLooks As ArrayList
+            Dim listLookNames, listPredefined, listLookHandles, listNumLooks As ArrayList
             ' Cleared before the query, so a missing or partial reply leaves the old list in place
             ' until Activate sets the flag again.
             bolTabChange = False
@@ -135,7 +135,7 @@ Public Class LooksPanel
                             If SubQueryResults("Predefined") IsNot Nothing Then
                                 bolTabChange = False
                                 listLookNames = CType(SubQueryResults("Name"), ArrayList)
-                                listLookPage = CType(SubQueryResults("Predefined"), ArrayList)
+                                listPredefined = CType(SubQueryResults("Predefined"), ArrayList)
                                 listLookHandles = CType(SubQueryResults("Handle"), ArrayList)
                                 listNumLooks = CType(SubQueryResults("NumLooks"), ArrayList)
                                 Me.cboSubPage.Items.Clear()
@@ -146,7 +146,7 @@ Public Class LooksPanel
                                 For iCount = 0 To listLookNames.Count - 1
                                     ' Pages whose Predefined column is True are skipped and never
                                     ' offered.
-                                    If listLookPage(iCount) = False Then  'this is not a predefined look
+                                    If listPredefined(iCount) = False Then  'this is not a predefined look
                                         cboSubPage.Items.Add(listLookNames(iCount))
                                         LookListHandles.Add(listLookHandles(iCount))
                                     End If
