@@ -115,7 +115,6 @@ Public Class LooksPanel
         ' Set by New and Activate.
         If bolTabChange = True Then
             Dim listStructure As New ArrayList
-            Dim arrLookList(2) As String
             Dim listLookNames, listPredefined, listLookHandles, listNumLooks As ArrayList
             ' Cleared before the query, so a missing or partial reply leaves the old list in place
             ' until Activate sets the flag again.
@@ -164,7 +163,6 @@ Public Class LooksPanel
             ' With no page selected, nothing is polled and the faders are left as they are.
             If cboSubPage.SelectedIndex <> -1 Then
                 Dim listSubstructure As New ArrayList
-                Dim listSublookdata As New ArrayList
                 listSubstructure.Add("Name")
                 listSubstructure.Add("Number")
                 listSubstructure.Add("Handle")
