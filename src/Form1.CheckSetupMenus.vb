@@ -245,7 +245,7 @@ Partial Public Class Form1 : Inherits System.Windows.Forms.Form
             'enter address into the Registry
             SetRegIP(tbxSetupIP.Text)
             'set global vars to begin using new address; the next call connects to HOSTNAME
-            TCPstate = 0
+            TCPstate = state.Offline
             TelnetConnection.CloseInstance()
             LblWarning.Visible = False
         End If

@@ -26,7 +26,7 @@ Partial Public Class Form1
         'Set scrolling speed in Setting tab
         cboAdvTime.SelectedIndex = 0
 
-        TCPstate = 0
+        TCPstate = state.Offline
 
         'Set version and warning.
         Dim vVersion As System.Version = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version

@@ -604,9 +604,9 @@ Partial Public Class Form1
         If conn.IsOpen Then
             MenuItem1.Text = "Connected To: " & HOSTNAME
         Else
-            ' While TCPstate is 1, the title shows the last telnet message instead of the slot
-            ' counter.
-            If TCPstate = 1 Then
+            ' While TCPstate is Connecting, the title shows the last telnet message instead of the
+            ' slot counter.
+            If TCPstate = state.Connecting Then
                 MenuItem1.Text = "Telnet:" & conn.lastMessage
             Else
                 MenuItem1.Text = "Not Connected " & iTimeSlot.ToString & " " & HOSTNAME

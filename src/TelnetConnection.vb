@@ -52,9 +52,9 @@ Public Class TelnetConnection
     Private Thread As Threading.Thread
     Public Function IsOpen() As Boolean
 
-        ' TCPstate 1 is set while Open runs on its own thread, so callers get False instead of
-        ' touching a half-built stream.
-        If TCPstate = 1 Then
+        ' TCPstate Connecting is set while Open runs on its own thread, so callers get False
+        ' instead of touching a half-built stream.
+        If TCPstate = state.Connecting Then
             Return False
         Else
             If client IsNot Nothing Then
@@ -65,7 +65,7 @@ Public Class TelnetConnection
                     ' A fresh TcpClient is not connected, so the first call after construction or
                     ' Cleanup starts the connection here. TCPstate is set before the thread starts
                     ' so a second call cannot start another.
-                    TCPstate = 1
+                    TCPstate = state.Connecting
                     Thread = New Threading.Thread(AddressOf Me.Open)
                     Thread.Start()
                     Return False
@@ -82,7 +82,7 @@ Public Class TelnetConnection
     Private supervisionTimer As Threading.Timer = Nothing
     Private Abort As Boolean
     Private Sub CheckConnection(ByVal st As Object)
-        If TCPstate = 1 Then Exit Sub
+        If TCPstate = state.Connecting Then Exit Sub
         ' RX timeout 10 seconds
         RXticks = RXticks + 1
         ' RXticks counts supervision ticks since data last arrived and reads reset it, so about 11
@@ -127,7 +127,7 @@ Public Class TelnetConnection
                 End If
             Catch ex As System.Net.Sockets.SocketException
                 busy = False
-                ' Cleanup sets TCPstate 0, so the next call reconnects.
+                ' Cleanup sets TCPstate Offline, so the next call reconnects.
                 Cleanup(ex)
             Catch ex2 As Exception
                 busy = False
@@ -229,14 +229,14 @@ Public Class TelnetConnection
             ' Abort stays set after Cleanup until a connect succeeds.
             Abort = False
             lastMessage = "Online"
-            TCPstate = 2
+            TCPstate = state.Online
             busy = False
             connecting = False
         Catch ex As System.Net.Sockets.SocketException
             Cleanup(ex)
         Catch ex2 As Exception
-            ' E.g. CloseInstance disposed the socket while it connected: Cleanup ends TCPstate 1,
-            ' which would otherwise keep every later IsOpen False.
+            ' E.g. CloseInstance disposed the socket while it connected: Cleanup ends TCPstate
+            ' Connecting, which would otherwise keep every later IsOpen False.
             Cleanup(ex2)
         End Try
     End Sub
@@ -300,7 +300,7 @@ Public Class TelnetConnection
         End If
         ' A closed TcpClient cannot connect again, so a new one is made for the next Open.
         client = New TcpClient()
-        TCPstate = 0
+        TCPstate = state.Offline
         busy = False
     End Sub
 End Class
