@@ -767,8 +767,8 @@ Partial Public Class Form1
                                     iSubLevels(I) = potarray(I).Level
                                     SendSubLevel(SubHandles.Item(J), LookListHandles(cboSubPage.SelectedIndex), potarray(I).Level)
                                 End If
-                                ' Type 1 gets a green handle, and any other type gets a red one.
-                                If SubType.Item(J) = 1 Then
+                                ' Additive looks get a green handle, and any other type gets a red one.
+                                If SubType.Item(J) = LookTypeEnum.LookTypeAdditive Then
                                     potarray(I).HandleColor = Color.SpringGreen
                                 Else
                                     potarray(I).HandleColor = Color.Red

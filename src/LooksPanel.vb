@@ -210,7 +210,7 @@ Public Class LooksPanel
                                     End If
                                     ' Type 1 is LookTypeAdditive; every other type gets a red
                                     ' handle.
-                                    If listSubTypes(h) = 1 Then
+                                    If listSubTypes(h) = LookTypeEnum.LookTypeAdditive Then
                                         potarray(iCount).HandleColor = Color.SpringGreen
                                     Else
                                         potarray(iCount).HandleColor = Color.Red
