@@ -767,7 +767,7 @@ Partial Public Class Form1
                                     iSubLevels(I) = potarray(I).Level
                                     SendSubLevel(SubHandles.Item(J), LookListHandles(cboSubPage.SelectedIndex), potarray(I).Level)
                                 End If
-                                ' Additive looks get a green handle, and any other type gets a red one.
+                                ' Additive looks get a green handle, and any other type a red one.
                                 If SubType.Item(J) = LookTypeEnum.LookTypeAdditive Then
                                     potarray(I).HandleColor = Color.SpringGreen
                                 Else
